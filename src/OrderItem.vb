@@ -31,7 +31,7 @@ Public Class OrderItem
         End Get
     End Property
 
-    Public ReadOnly Property Amt As Decimal
+    Public ReadOnly Property Amt As Decimal Implements ISetItem.Amt
         Get
             Return _price * _qty
         End Get
@@ -118,7 +118,7 @@ Public Class OrderItem
         End Get
     End Property
 
-    Public ReadOnly Property LVITem() As S1LV
+    Public ReadOnly Property LVITem() As S1LV Implements ISetItem.LVITem
         Get
             Return _LVItem
         End Get
@@ -179,7 +179,7 @@ Public Class OrderItem
         Next
     End Sub
 
-    Public Property ItemNote As String
+    Public Property ItemNote As String Implements ISetItem.ItemNote
         Get
             Return _itemNote
         End Get

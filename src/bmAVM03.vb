@@ -1780,7 +1780,7 @@ L1:
                 GoTo L2
         End Select
 
-        lQStatus = ""
+        lQStatus = Chr(16) & Chr(4) & Chr(4)
         PortPut(liF, lQStatus)   '送出查狀態要求
         Call Pause(0.1)     '等待
 

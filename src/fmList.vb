@@ -1623,7 +1623,7 @@ ErrorHandler:
         oCheck.CustCount03 = OUT_10
         oCheck.CustCount04 = OUT_50
 
-        If PAY_TYPE = "2" Then
+        If PAY_TYPE = "2" Or msPayType = "2" Then
             oCheck.PayAmt2 = oCheck.OrderAmt
             oCheck.CashAmt = 0
             oCheck.PayType = "2"

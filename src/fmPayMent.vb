@@ -282,6 +282,8 @@ ErrorHandler:
             psInvBNo = lblInvBNo.Text
             psCarrierType = mvCarrierType
             psCarrierCode = lblCarrierCode.Text
+            psPayType = msPayType
+            psChangeMsg = msChangeMsg
             ShowPay = True
         End If
 ExitHandler:

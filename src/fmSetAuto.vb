@@ -256,7 +256,7 @@ Err_Handler:
         ' through OK, which closes the dialog. Any result other than NeedQty or NormalQty leaves
         ' the quantity unchanged.
         Select Case mItem.LVITem.CheckQty(1)
-            Case Popup.SelectQty.NeedQty
+            Case CompareResult.equal
                 mItem.Qty += 1
                 If cmdNext.Visible = True Then
                     cmdNext.PerformClick()
@@ -264,7 +264,7 @@ Err_Handler:
                     cmdOK.PerformClick()
                 End If
                 Exit Sub
-            Case Popup.SelectQty.NormalQty
+            Case CompareResult.small
                 mItem.Qty += 1
                 j = mButtonList.IndexOf(oButton)
                 mQtyTextList(j).Text = mItem.Qty
