@@ -64,9 +64,9 @@ Err_Exit:
 
         goFC.BeginTrans()
         lbTrans = True
-        ExecuteWithDate("DELETE FROM ORDERI WHERE OrderDate < ?", lsDate)
-        ExecuteWithDate("DELETE FROM ORDERH WHERE OrderDate < ?", lsDate)
-        ExecuteWithDate("DELETE FROM OCHECK WHERE CheckDate < ?", lsDate)
+        goFC.Run("DELETE FROM ORDERI WHERE OrderDate < ?", lsDate)
+        goFC.Run("DELETE FROM ORDERH WHERE OrderDate < ?", lsDate)
+        goFC.Run("DELETE FROM OCHECK WHERE CheckDate < ?", lsDate)
         goFC.CommitTrans()
         lbTrans = False
         goFC.SetParamValue("AVM_ClearDate", lsToday)
@@ -78,10 +78,6 @@ Exit_Function:
 Err_Exit:
         ErrorSave("AVM_ClearTxnData", "")
         Resume Exit_Function
-    End Sub
-
-    Private Sub ExecuteWithDate(ByVal psSQL As String, ByVal psDate As String)
-        'TODO: parameterized execute from the data layer
     End Sub
 
 End Module
