@@ -1061,7 +1061,7 @@ ErrorHandler:
         WriteLog(lvMsg)
 
         '月初 要檢查發票字軌是否有修改, 以免使用舊號碼.
-        If Day(gOPDate) = 1 Then
+        If DateAndTime.Day(gOPDate) = 1 Then
             '單月
             If Month(gOPDate) Mod 2 = 1 Then
                 lvMsg = _T("月初檢查發票字軌是否有修改.", "")
