@@ -5,7 +5,7 @@ cd "$(dirname "$0")"
 export MONO_IOMAP=all
 for s in DB/*.sql; do [ -f "${s%.sql}.db" ] || sqlite3 "${s%.sql}.db" < "$s"; done
 cd EXE
-mono DeviceSim.exe ../DAT/AP7.ini &
+mono DeviceSim.exe ../DAT/AP7.ini 0<&0 &
 sleep 1
 mono AVM03.exe "$@" &
 wait %1
