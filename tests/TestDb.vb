@@ -1,0 +1,34 @@
+''' <summary>
+''' Shared test helper: fresh SQLite databases made from the schemas in DB\ (by the sqlite3 CLI),
+''' and the "WorkDir" collection for tests that change the working directory.
+''' </summary>
+Public Module TestDb
+    ''' <summary>The repository's DB folder (the tests run from EXE\).</summary>
+    Public ReadOnly Property SchemaDir As String =
+        IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "DB"))
+
+    ''' <summary>
+    ''' Makes psDir/psSchema.db from DB/psSchema.sql (psDir "" = a new temp folder) and returns
+    ''' its full path.
+    ''' </summary>
+    Public Function NewTestDb(Optional ByVal psSchema As String = "BKSQL", Optional ByVal psDir As String = "") As String
+        If psDir = "" Then psDir = IO.Path.Combine(IO.Path.GetTempPath(), "avm03_" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(psDir)
+        Dim lsDb As String = IO.Path.Combine(psDir, psSchema & ".db")
+        Dim lsSql As String = IO.Path.Combine(SchemaDir, psSchema & ".sql")
+        Dim lP = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("sqlite3", """" & lsDb & """ "".read '" & lsSql & "'""") With {.UseShellExecute = False})
+        lP.WaitForExit()
+        If lP.ExitCode <> 0 Then Throw New InvalidOperationException("sqlite3 failed on " & lsSql)
+        Return lsDb
+    End Function
+
+    ''' <summary>The program's connection string for a database file.</summary>
+    Public Function TestCntStr(ByVal psDbPath As String) As String
+        Return "DRIVER=SQLite3 ODBC Driver;Database=" & psDbPath & ";"
+    End Function
+End Module
+
+''' <summary>Tests that change Environment.CurrentDirectory: run alone, not beside other classes.</summary>
+<CollectionDefinition("WorkDir", DisableParallelization:=True)>
+Public Class WorkDirCollection
+End Class
