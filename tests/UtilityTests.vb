@@ -1,4 +1,6 @@
 ' Rules of the FitsVBUtility and HurcoCRC replacements that the program rests on.
+' They change the globals gINIFile and gWorkDir: run alone.
+<Collection("WorkDir")>
 Public Class UtilityTests
 
     Private Shared Function TempIni() As String
@@ -86,8 +88,19 @@ Public Class UtilityTests
     End Sub
 
     <Fact>
+    Public Sub ConnectADO_OpensOrReportsTheDataSource()
+        Dim cnn As ADODB.Connection = Nothing
+        Assert.True(ConnectADO(TestCntStr(NewTestDb()), cnn, 5))
+        Assert.Equal(1, cnn.State)
+        Dim lsBad = "/nonexistent_" & Guid.NewGuid().ToString("N") & "/BKSQL.db"
+        Assert.False(ConnectADO(TestCntStr(lsBad), cnn, 5))
+        Assert.Equal(lsBad, gDS)
+    End Sub
+
+    <Fact>
     Public Sub WriteLog_WorksWithAWindowsDrivePath()
         Dim d = "C:\AVM03Test" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim lsWorkDir = gWorkDir
         Try
             gWorkDir = d
             WriteLog("first")
@@ -97,6 +110,7 @@ Public Class UtilityTests
             Assert.Matches("^\d{4}/\d\d/\d\d \d\d:\d\d:\d\d first$", Assert.Single(IO.File.ReadAllLines(Assert.Single(logs))))
             Assert.True(FileExists(d & "\other.log"))
         Finally
+            gWorkDir = lsWorkDir
             If DirExists(d) Then IO.Directory.Delete(FSPath(d), True)
         End Try
     End Sub
