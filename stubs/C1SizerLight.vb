@@ -1,0 +1,77 @@
+' Replacement of the outside component C1SizerLight, written from the program's callers: when
+' its host form is resized (the start-up sizes every form to the screen), it scales the form's
+' controls, and their fonts when ResizeFonts is on, in proportion to the change of client size.
+Imports System.ComponentModel
+
+Namespace C1.Win.C1Sizer
+    Public Class C1SizerLight
+        Inherits Component
+        Implements ISupportInitialize
+
+        Private WithEvents mForm As Form
+        Private mSize As Size
+        Private mEnabled As Boolean = True
+        Private mInit As Boolean
+
+        Public Property ResizeFonts As Boolean = True
+
+        Public Sub New(ByVal container As IContainer)
+            container.Add(Me)
+        End Sub
+
+        ''' <summary>While off, resizes are not followed; switching on scales from the size last followed.</summary>
+        Public Property Enabled As Boolean
+            Get
+                Return mEnabled
+            End Get
+            Set(value As Boolean)
+                mEnabled = value
+                Apply()
+            End Set
+        End Property
+
+        ''' <summary>Names the host form. The flag is taken as given; the scaling follows Enabled.</summary>
+        Public Sub SetAutoResize(ByVal form As Form, ByVal value As Boolean)
+            mForm = form
+            mSize = form.ClientSize
+        End Sub
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+            mInit = True
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+            mInit = False
+            If mForm IsNot Nothing Then mSize = mForm.ClientSize
+        End Sub
+
+        Private Sub mForm_Resize(sender As Object, e As EventArgs) Handles mForm.Resize
+            Apply()
+        End Sub
+
+        Private Sub Apply()
+            If mForm Is Nothing OrElse mInit OrElse Not mEnabled OrElse mForm.WindowState = FormWindowState.Minimized Then Exit Sub
+            Dim now = mForm.ClientSize
+            If now = mSize OrElse mSize.Width = 0 OrElse mSize.Height = 0 OrElse now.Width = 0 OrElse now.Height = 0 Then Exit Sub
+            Dim sx = now.Width / mSize.Width, sy = now.Height / mSize.Height
+            mSize = now
+            mForm.SuspendLayout()
+            ScaleChildren(mForm, sx, sy)
+            mForm.ResumeLayout()
+        End Sub
+
+        ' Parents before children, so that each control's own bounds are the last set. A font
+        ' equal to its parent's is inherited and follows the parent; others are scaled here.
+        Private Sub ScaleChildren(ByVal parent As Control, ByVal sx As Double, ByVal sy As Double)
+            Dim parentFont = parent.Font
+            For Each c As Control In parent.Controls
+                Dim ownFont = Not c.Font.Equals(parentFont) OrElse parent Is mForm
+                c.SetBounds(CInt(c.Left * sx), CInt(c.Top * sy), CInt(c.Width * sx), CInt(c.Height * sy))
+                If ResizeFonts AndAlso ownFont Then
+                    c.Font = New Font(c.Font.FontFamily, CSng(c.Font.Size * Math.Min(sx, sy)), c.Font.Style, c.Font.Unit)
+                End If
+                ScaleChildren(c, sx, sy)
+            Next
+        End Sub
+    End Class
+End Namespace
