@@ -9,6 +9,7 @@ Namespace C1.Win.C1Sizer
         Implements ISupportInitialize
 
         Private WithEvents mForm As Form
+        Private mBase As Size
         Private mSize As Size
         Private mEnabled As Boolean = True
         Private mInit As Boolean
@@ -33,16 +34,20 @@ Namespace C1.Win.C1Sizer
         ''' <summary>Names the host form. The flag is taken as given; the scaling follows Enabled.</summary>
         Public Sub SetAutoResize(ByVal form As Form, ByVal value As Boolean)
             mForm = form
-            mSize = form.ClientSize
         End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
             mInit = True
         End Sub
 
+        ' The designer's size is the base. The form's own automatic scaling, still pending in the
+        ' designer code, is turned off: this component does the scaling.
         Public Sub EndInit() Implements ISupportInitialize.EndInit
             mInit = False
-            If mForm IsNot Nothing Then mSize = mForm.ClientSize
+            If mForm Is Nothing Then Exit Sub
+            mForm.AutoScaleMode = AutoScaleMode.None
+            mBase = mForm.ClientSize
+            mSize = mBase
         End Sub
 
         Private Sub mForm_Resize(sender As Object, e As EventArgs) Handles mForm.Resize
@@ -52,25 +57,31 @@ Namespace C1.Win.C1Sizer
         Private Sub Apply()
             If mForm Is Nothing OrElse mInit OrElse Not mEnabled OrElse mForm.WindowState = FormWindowState.Minimized Then Exit Sub
             Dim now = mForm.ClientSize
-            If now = mSize OrElse mSize.Width = 0 OrElse mSize.Height = 0 OrElse now.Width = 0 OrElse now.Height = 0 Then Exit Sub
+            If now = mSize OrElse mBase.Width = 0 OrElse mBase.Height = 0 OrElse now.Width = 0 OrElse now.Height = 0 Then Exit Sub
             Dim sx = now.Width / mSize.Width, sy = now.Height / mSize.Height
+            ' Fonts follow the smaller of the two proportions to the designer's size.
+            Dim sf = FontScale(now) / FontScale(mSize)
             mSize = now
             mForm.SuspendLayout()
-            ScaleChildren(mForm, sx, sy)
+            ScaleChildren(mForm, sx, sy, sf)
             mForm.ResumeLayout()
         End Sub
 
         ' Parents before children, so that each control's own bounds are the last set. A font
         ' equal to its parent's is inherited and follows the parent; others are scaled here.
-        Private Sub ScaleChildren(ByVal parent As Control, ByVal sx As Double, ByVal sy As Double)
+        Private Function FontScale(ByVal sz As Size) As Double
+            Return Math.Min(sz.Width / mBase.Width, sz.Height / mBase.Height)
+        End Function
+
+        Private Sub ScaleChildren(ByVal parent As Control, ByVal sx As Double, ByVal sy As Double, ByVal sf As Double)
             Dim parentFont = parent.Font
             For Each c As Control In parent.Controls
                 Dim ownFont = Not c.Font.Equals(parentFont) OrElse parent Is mForm
                 c.SetBounds(CInt(c.Left * sx), CInt(c.Top * sy), CInt(c.Width * sx), CInt(c.Height * sy))
-                If ResizeFonts AndAlso ownFont Then
-                    c.Font = New Font(c.Font.FontFamily, CSng(c.Font.Size * Math.Min(sx, sy)), c.Font.Style, c.Font.Unit)
+                If ResizeFonts AndAlso ownFont AndAlso sf <> 1 Then
+                    c.Font = New Font(c.Font.FontFamily, CSng(c.Font.Size * sf), c.Font.Style, c.Font.Unit)
                 End If
-                ScaleChildren(c, sx, sy)
+                ScaleChildren(c, sx, sy, sf)
             Next
         End Sub
     End Class
