@@ -1,7 +1,6 @@
 ' Replacement of the outside grid control C1FlexGridClassic, written from the program's callers:
 ' a WinForms control that keeps its cells (one fixed header row, optional fixed columns) and
 ' draws them, with the members and enums the designers and the code use.
-Imports System.ComponentModel
 
 Namespace C1.Win.C1FlexGrid
     Public Enum HighLightEnum
@@ -36,7 +35,7 @@ Namespace C1.Win.C1FlexGrid.Classic
 
     Public Class C1FlexGridClassic
         Inherits Control
-        Implements ISupportInitialize
+        Implements ComponentModel.ISupportInitialize
 
         Private Class GridRow
             Public Cells() As Object
@@ -87,10 +86,10 @@ Namespace C1.Win.C1FlexGrid.Classic
             Rows = 1
         End Sub
 
-        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        Public Sub BeginInit() Implements ComponentModel.ISupportInitialize.BeginInit
         End Sub
 
-        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        Public Sub EndInit() Implements ComponentModel.ISupportInitialize.EndInit
             UpdateView()
         End Sub
 

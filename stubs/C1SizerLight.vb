@@ -1,12 +1,11 @@
 ' Replacement of the outside component C1SizerLight, written from the program's callers: when
 ' its host form is resized (the start-up sizes every form to the screen), it scales the form's
 ' controls, and their fonts when ResizeFonts is on, in proportion to the change of client size.
-Imports System.ComponentModel
 
 Namespace C1.Win.C1Sizer
     Public Class C1SizerLight
-        Inherits Component
-        Implements ISupportInitialize
+        Inherits ComponentModel.Component
+        Implements ComponentModel.ISupportInitialize
 
         Private WithEvents mForm As Form
         Private mBase As Size
@@ -16,7 +15,7 @@ Namespace C1.Win.C1Sizer
 
         Public Property ResizeFonts As Boolean = True
 
-        Public Sub New(ByVal container As IContainer)
+        Public Sub New(ByVal container As ComponentModel.IContainer)
             container.Add(Me)
         End Sub
 
@@ -36,13 +35,13 @@ Namespace C1.Win.C1Sizer
             mForm = form
         End Sub
 
-        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        Public Sub BeginInit() Implements ComponentModel.ISupportInitialize.BeginInit
             mInit = True
         End Sub
 
         ' The designer's size is the base. The form's own automatic scaling, still pending in the
         ' designer code, is turned off: this component does the scaling.
-        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        Public Sub EndInit() Implements ComponentModel.ISupportInitialize.EndInit
             mInit = False
             If mForm Is Nothing Then Exit Sub
             mForm.AutoScaleMode = AutoScaleMode.None
