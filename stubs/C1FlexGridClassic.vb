@@ -349,7 +349,7 @@ Namespace C1.Win.C1FlexGrid.Classic
                         g.FillRectangle(b, rc)
                     End Using
                     Dim text = CStr(Item(r, c))
-                    Dim flags = TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis Or
+                    Dim flags = TextFormatFlags.SingleLine Or TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis Or
                         If(IsNumeric(text), TextFormatFlags.Right, TextFormatFlags.Left)
                     TextRenderer.DrawText(g, text, Font, Rectangle.Inflate(rc, -2, 0), fore, flags)
                     If If(fixedCell, GridLinesFixed, GridLines) <> GridStyleSettings.flexGridNone Then
