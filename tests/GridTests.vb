@@ -100,4 +100,22 @@ Public Class GridTests
             Assert.Equal(Drawing.Color.Blue.ToArgb, bmp.GetPixel(190, 45).ToArgb)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub FitsGridLoadsARecordSetUnderItsHeaderAndReadsByName()
+        Dim lFC As New FitsConnection(TestCntStr(NewTestDb()))
+        lFC.Execute("INSERT INTO TBLAREA (AreaNo, AreaName) VALUES (1, '內用')")
+        lFC.Execute("INSERT INTO TBLAREA (AreaNo) VALUES (2)")
+        Dim g As New FitsGrid(NewGrid(10))
+        g.FormatString = "<區號"
+        g.Rows = 1
+        g.LoadRecordSet(lFC.Execute("SELECT AreaNo, AreaName FROM TBLAREA ORDER BY AreaNo"))
+        Assert.Equal(2, g.LastRow)
+        Assert.Equal(1, g.LastCol)
+        Assert.Equal("區號", g(0, 0))
+        Assert.Equal("內用", g(1, "areaname"))
+        Assert.Equal("2", g(2, 0))
+        Assert.Equal("", g(2, "AreaName"))
+        Assert.Equal("AreaName", g.ColumnName(1))
+    End Sub
 End Class
