@@ -50,9 +50,8 @@ Namespace C1.Win.C1FlexGrid.Classic
         Private mHidden As New List(Of Boolean)
         Private mRow As Integer = -1
         Private mTopRow As Integer = FIXED_ROWS
-        Private mColumnInfo As String = ""
         Private WithEvents mScroll As New VScrollBar
-        Private mScrollBars As ScrollBars = ScrollBars.Both
+        Private mScrollBars As Windows.Forms.ScrollBars = Windows.Forms.ScrollBars.Both
 
         Public Property FixedCols As Integer = 1
         Public Property ExtendLastCol As Boolean
@@ -94,21 +93,14 @@ Namespace C1.Win.C1FlexGrid.Classic
         End Sub
 
         ''' <summary>The designer's column layout; its first field is the column count.</summary>
-        Public Property ColumnInfo As String
-            Get
-                Return mColumnInfo
-            End Get
+        Public WriteOnly Property ColumnInfo As String
             Set(value As String)
-                mColumnInfo = value
                 Dim n As Integer
                 If Integer.TryParse(Split(value & "", ",")(0), n) Then Cols = n
             End Set
         End Property
 
-        Public Property ScrollBars As ScrollBars
-            Get
-                Return mScrollBars
-            End Get
+        Public WriteOnly Property ScrollBars As ScrollBars
             Set(value As ScrollBars)
                 mScrollBars = value
                 UpdateView()
@@ -162,10 +154,7 @@ Namespace C1.Win.C1FlexGrid.Classic
         End Property
 
         ''' <summary>The first scrolling row shown under the fixed row.</summary>
-        Public Property TopRow As Integer
-            Get
-                Return mTopRow
-            End Get
+        Public WriteOnly Property TopRow As Integer
             Set(value As Integer)
                 mTopRow = value
                 UpdateView()
@@ -214,21 +203,15 @@ Namespace C1.Win.C1FlexGrid.Classic
             End Set
         End Property
 
-        Public Property FontSize As Single
-            Get
-                Return Font.SizeInPoints
-            End Get
+        Public WriteOnly Property FontSize As Single
             Set(value As Single)
                 Font = New Font(Font.FontFamily, value, Font.Style)
                 UpdateView()
             End Set
         End Property
 
-        ''' <summary>Only flexcpBackColor: reads the colour of (r1, c1), sets it on the range.</summary>
-        Public Property Cell(ByVal setting As CellPropertySettings, ByVal row1 As Integer, ByVal col1 As Integer, Optional ByVal row2 As Integer = -1, Optional ByVal col2 As Integer = -1) As Object
-            Get
-                Return mRows(row1).Back(col1)
-            End Get
+        ''' <summary>Only flexcpBackColor: sets the back colour of the range.</summary>
+        Public WriteOnly Property Cell(ByVal setting As CellPropertySettings, ByVal row1 As Integer, ByVal col1 As Integer, Optional ByVal row2 As Integer = -1, Optional ByVal col2 As Integer = -1) As Object
             Set(value As Object)
                 If row2 < 0 Then row2 = row1
                 If col2 < 0 Then col2 = col1
@@ -283,7 +266,7 @@ Namespace C1.Win.C1FlexGrid.Classic
             If mRow >= Rows Then mRow = Rows - 1
             Dim maxTop = Math.Max(FIXED_ROWS, Rows - PageRows())
             mTopRow = Math.Max(FIXED_ROWS, Math.Min(mTopRow, maxTop))
-            Dim need = (mScrollBars And ScrollBars.Vertical) <> 0 AndAlso maxTop > FIXED_ROWS
+            Dim need = (mScrollBars And Windows.Forms.ScrollBars.Vertical) <> 0 AndAlso maxTop > FIXED_ROWS
             mScroll.Visible = need
             If need Then
                 mScroll.Minimum = FIXED_ROWS

@@ -5,7 +5,6 @@
 Namespace FitsAPI
     Public Class FitsGrid
         Private ReadOnly mGrid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic
-        Private mFormat As String = ""
         Private mNames As New List(Of String)
 
         Public Sub New(ByVal pGrid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)
@@ -19,14 +18,9 @@ Namespace FitsAPI
         End Property
 
         ''' <summary>Column titles separated by "|", each may start with an alignment mark (&lt; &gt; ^); sets Cols and row 0.</summary>
-        Public Property FormatString As String
-            Get
-                Return mFormat
-            End Get
+        Public WriteOnly Property FormatString As String
             Set(ByVal value As String)
-                mFormat = value
                 Dim titles = Split(value, "|")
-                If mGrid.Rows < 1 Then mGrid.Rows = 1
                 mGrid.Cols = titles.Length
                 For k As Integer = 0 To titles.Length - 1
                     mGrid(0, k) = titles(k).TrimStart("<"c, ">"c, "^"c)
@@ -35,10 +29,7 @@ Namespace FitsAPI
         End Property
 
         ''' <summary>Column names separated by "|", used by Item(row, name) and ColumnName.</summary>
-        Public Property ColNames As String
-            Get
-                Return Join(mNames.ToArray(), "|")
-            End Get
+        Public WriteOnly Property ColNames As String
             Set(ByVal value As String)
                 mNames = New List(Of String)(Split(value, "|"))
             End Set
@@ -58,13 +49,10 @@ Namespace FitsAPI
             End Set
         End Property
 
-        Default Public Property Item(ByVal row As Integer, ByVal name As String) As String
+        Default Public ReadOnly Property Item(ByVal row As Integer, ByVal name As String) As String
             Get
                 Return Item(row, ColIndex(name))
             End Get
-            Set(ByVal value As String)
-                Item(row, ColIndex(name)) = value
-            End Set
         End Property
 
         Private Function ColIndex(ByVal name As String) As Integer
@@ -82,10 +70,7 @@ Namespace FitsAPI
             End Set
         End Property
 
-        Public Property Rows As Integer
-            Get
-                Return mGrid.Rows
-            End Get
+        Public WriteOnly Property Rows As Integer
             Set(ByVal value As Integer)
                 mGrid.Rows = value
             End Set
@@ -103,10 +88,7 @@ Namespace FitsAPI
             End Get
         End Property
 
-        Public Property FixedCols As Integer
-            Get
-                Return mGrid.FixedCols
-            End Get
+        Public WriteOnly Property FixedCols As Integer
             Set(ByVal value As Integer)
                 mGrid.FixedCols = value
             End Set

@@ -52,16 +52,6 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub BackColourFollowsItsRow()
-        Dim g = NewGrid(3)
-        g.AddItem("a") : g.AddItem("b")
-        g.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpBackColor, 2, 0, 2, g.Cols - 1) = Drawing.Color.LightGray
-        Assert.Equal(Drawing.Color.LightGray, g.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpBackColor, 2, 2))
-        g.RemoveItem(1)
-        Assert.Equal(Drawing.Color.LightGray, g.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpBackColor, 1, 0))
-    End Sub
-
-    <Fact>
     Public Sub TopRowBringsTheLastRowIntoViewAndClickSelectsTheRowUnderTheMouse()
         Dim g As New TestGrid With {.RowHeightMin = 20, .Height = 100}
         g.Cols = 1 : g.Rows = 1
@@ -72,7 +62,8 @@ Public Class GridTests
         Assert.False(g.RowIsVisible(10))
         g.TopRow = g.Rows - 1
         Assert.True(g.RowIsVisible(10))
-        Assert.Equal(7, g.TopRow)
+        Assert.True(g.RowIsVisible(7))
+        Assert.False(g.RowIsVisible(6))
         g.Press(25)
         Assert.Equal(7, g.Row)
         g.Press(5)
@@ -80,19 +71,19 @@ Public Class GridTests
     End Sub
 
     <Fact>
-    Public Sub HiddenColumnsTakeNoSpaceAndTheLastColumnExtends()
+    Public Sub HiddenColumnsTakeNoSpaceTheLastColumnExtendsAndBackColourFollowsItsRow()
         Dim g = NewGrid(3)
         g.FixedCols = 0
         g.Size = New Drawing.Size(200, 60)
         g.RowHeightMin = 30
         g.GridLines = C1.Win.C1FlexGrid.Classic.GridStyleSettings.flexGridNone
-        g.AddItem("")
+        g.AddItem("") : g.AddItem("")
         g.ColWidth(0) = 50 : g.ColWidth(1) = 50 : g.ColWidth(2) = 50
         g.ColHidden(1) = True
         g.ExtendLastCol = True
-        g.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpBackColor, 1, 0) = Drawing.Color.Red
-        g.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpBackColor, 1, 1) = Drawing.Color.Lime
-        g.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpBackColor, 1, 2) = Drawing.Color.Blue
+        g.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpBackColor, 2, 0) = Drawing.Color.Red
+        g.Cell(C1.Win.C1FlexGrid.Classic.CellPropertySettings.flexcpBackColor, 2, 1, 2, 2) = Drawing.Color.Blue
+        g.RemoveItem(1)
         Using bmp As New Drawing.Bitmap(200, 60)
             g.DrawToBitmap(bmp, New Drawing.Rectangle(0, 0, 200, 60))
             Assert.Equal(Drawing.Color.Red.ToArgb, bmp.GetPixel(25, 45).ToArgb)
