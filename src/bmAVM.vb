@@ -40,7 +40,7 @@ Module bmAVM
     ''' </summary>
     Public Sub ClearPOSONfile()
         On Error GoTo Err_Exit
-        If FileExists(POSON_FILE) Then Kill(POSON_FILE)
+        If FileExists(POSON_FILE) Then Kill(FSPath(POSON_FILE))
 Exit_Function:
         On Error Resume Next
         Exit Sub

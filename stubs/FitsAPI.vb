@@ -37,7 +37,7 @@ Namespace FitsAPI
             Return New FitsRS(mCnn.Execute(psSQL))
         End Function
 
-        Friend Function Run(ByVal psSQL As String, ByVal ParamArray paValues() As Object) As ADODB.Recordset
+        Public Function Run(ByVal psSQL As String, ByVal ParamArray paValues() As Object) As ADODB.Recordset
             Return mCnn.Run(psSQL, paValues)
         End Function
 
