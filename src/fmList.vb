@@ -808,7 +808,7 @@ ErrorHandler:
         Dim lvTokens() As String
         Dim lvToolTip As New System.Windows.Forms.ToolTip
 
-        picTop.Load(App.Path & "\WelcomeTop.jpg")
+        picTop.Load(FSPath(App.Path & "\WelcomeTop.jpg"))
         Timer1.Interval = 1000
         Timer1.Enabled = True
 

@@ -35,8 +35,8 @@ Err_Exit:
         bmBase.WriteLog("VerID: " & msVERSION_ID)
         lblVersion.Text = msVERSION_ID
 
-        picTop.Load(App.Path & "\WelcomeTop.jpg")
-        picBottom.Load(App.Path & "\WelcomeBottom.jpg")
+        picTop.Load(FSPath(App.Path & "\WelcomeTop.jpg"))
+        picBottom.Load(FSPath(App.Path & "\WelcomeBottom.jpg"))
 
         ' Dine-in defaults to area and table 88, and takeaway to 99. These apply only when tblinfo
         ' has no row with the same name.
