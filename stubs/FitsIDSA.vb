@@ -62,7 +62,7 @@ Namespace FitsIDSA
             Me.AcceptButton = cmdOK
             Me.CancelButton = cmdExit
             Me.BackColor = Color.FromArgb(255, 255, 192)
-            Me.ClientSize = New Size(480, 290)
+            Me.ClientSize = New Size(480, 300)
             Me.ControlBox = False
             Me.Font = oFont
             Me.FormBorderStyle = FormBorderStyle.FixedDialog
