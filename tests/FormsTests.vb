@@ -1,8 +1,8 @@
 ' Rules of the program's own dialogs: a timer taps their buttons while they are open.
 Public Class FormsTests
 
-    Private Shared Sub Later(ByVal pAct As Action)
-        Dim t As New Windows.Forms.Timer With {.Interval = 300}
+    Private Shared Sub Later(ByVal pAct As Action, Optional ByVal piMs As Integer = 300)
+        Dim t As New Windows.Forms.Timer With {.Interval = piMs}
         AddHandler t.Tick, Sub()
                                t.Stop()
                                pAct()
@@ -29,6 +29,7 @@ Public Class FormsTests
         Dim f As New AVM03.fmSetInvoice()
         Dim sBNo As String = "87654321"
         Dim bOpenAfter7 As Boolean
+        Later(Sub() f.Close(), 10000)                                   'a dialog left open fails, not hangs
         Later(Sub()
                   Ctl(Of Windows.Forms.TextBox)(f).Text = ""
                   Tap(f, "1", "2", "3", "4", "5", "6", "7", "確認")
@@ -56,6 +57,7 @@ Public Class FormsTests
     Public Sub Msg_WithSecondsClosesItself()
         Dim f As New AVM03.frmMsg()
         Dim bOKShown As Boolean = True
+        Later(Sub() f.Close(), 10000)
         Later(Sub() bOKShown = Ctl(Of Windows.Forms.Button)(f, "確定").Visible)
         Dim sw = Diagnostics.Stopwatch.StartNew()
         f.ShowMsg("wait", 1, True)
