@@ -1,5 +1,3 @@
-Imports System.Text
-
 ''' <summary>
 ''' The e-invoice printer: setInvPrinter and fmList.ProcInvoice fill the properties, and the Print
 ''' methods send the invoice proof or the transaction detail to InvPrintPort as ESC/POS text.
@@ -71,7 +69,7 @@ Public Class InvPrinter
     ''' transaction detail with the carrier or love code instead.
     ''' </summary>
     Public Function PrintInvCarrier(ByVal plsItems As List(Of String)) As Boolean
-        Dim sb As New StringBuilder
+        Dim sb As New System.Text.StringBuilder
         sb.Append(frmTM88.ESC_BIG).Append("電子發票").Append(vbLf).Append(frmTM88.ESC_NORMAL)
         AppendInvLines(sb)
         If CarrierCode <> "" Then sb.Append("載具:").Append(CarrierType).Append(" ").Append(CarrierCode).Append(vbLf)
@@ -85,7 +83,7 @@ Public Class InvPrinter
     ''' printed too.
     ''' </summary>
     Public Function PrintInvEList2(ByVal plsItems As List(Of String), ByVal psCardLine As String) As Boolean
-        Dim sb As New StringBuilder
+        Dim sb As New System.Text.StringBuilder
         sb.Append(frmTM88.ESC_BIG).Append("交易明細").Append(vbLf).Append(frmTM88.ESC_NORMAL)
         AppendInvLines(sb)
         AppendItems(sb, plsItems)
@@ -98,7 +96,7 @@ Public Class InvPrinter
 
     Private Function PrintProof(ByVal plsItems As List(Of String), ByVal pbReprint As Boolean) As Boolean
         On Error GoTo ErrorHandler
-        Dim sb As New StringBuilder
+        Dim sb As New System.Text.StringBuilder
         Dim lvDate As Date = CVDate(InvDate)
         ' The period is the pair of months in the ROC calendar, e.g. 115年11-12月; the barcode
         ' holds the period's even month, the number and the random code.
@@ -134,14 +132,14 @@ ErrorHandler:
         Return False
     End Function
 
-    Private Sub AppendInvLines(ByVal sb As StringBuilder)
+    Private Sub AppendInvLines(ByVal sb As System.Text.StringBuilder)
         sb.Append("發票號碼:").Append(InvNO).Append(vbLf)
         sb.Append("日期:").Append(InvDate).Append(" 隨機碼:").Append(RandomCode).Append(vbLf)
         If CheckNo <> "" Then sb.Append("單號:").Append(CheckNo).Append(vbLf)
         If BNo <> "" Then sb.Append("買方:").Append(BNo).Append(vbLf)
     End Sub
 
-    Private Sub AppendItems(ByVal sb As StringBuilder, ByVal plsItems As List(Of String))
+    Private Sub AppendItems(ByVal sb As System.Text.StringBuilder, ByVal plsItems As List(Of String))
         sb.Append(New String("-"c, WIDTH)).Append(vbLf)
         For Each lvItem As String In plsItems
             Dim f() As String = Split(lvItem, ":")
@@ -153,7 +151,7 @@ ErrorHandler:
         sb.Append(frmTM88.LineLR("總計:", CStr(InvAmt), WIDTH)).Append(vbLf)
     End Sub
 
-    Private Function Send(ByVal sb As StringBuilder) As Boolean
+    Private Function Send(ByVal sb As System.Text.StringBuilder) As Boolean
         Dim lvErr As String = ""
         If frmTM88.PortPrint(InvPrintPort, sb.ToString, lvErr) Then Return True
         WriteLog("InvPrinter:" & lvErr)

@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.Text
-
 ''' <summary>
 ''' The e-invoice number range and files. Registry BK3\IP: NextInvNo (the next number to issue,
 ''' "" once the range is spent), MaxInvNo (the range end), LastInvNo (the last issued),
@@ -22,8 +19,8 @@ Module bmInvE
         Dim lvDir As String = GetSetting("BK3", "IP", "InvE_Dir")
         If lvDir = "" Then Exit Sub
         If DirExists(lvDir) = False Then Exit Sub
-        Directory.CreateDirectory(AddBackslash(lvDir, "\") & "ADD")
-        Directory.CreateDirectory(AddBackslash(lvDir, "\") & "ERR")
+        IO.Directory.CreateDirectory(AddBackslash(lvDir, "\") & "ADD")
+        IO.Directory.CreateDirectory(AddBackslash(lvDir, "\") & "ERR")
         Exit Sub
 ErrorHandler:
         ErrorSave("Create_InvE", "")
@@ -75,8 +72,8 @@ ErrorHandler:
         Dim lvNext As String = GetSetting("BK3", "IP", "NextInvNo")
         Dim lvLast As String = GetSetting("BK3", "IP", "LastInvNo")
         Dim lvMsg As String
-        If File.Exists(lvFile) Then
-            Dim lvLines() As String = File.ReadAllLines(lvFile)
+        If IO.File.Exists(lvFile) Then
+            Dim lvLines() As String = IO.File.ReadAllLines(lvFile)
             Dim lvFileLast As String = If(lvLines.Length > 1, Trim(lvLines(1)), "")
             If lvFileLast <> "" And LeftFS(lvFileLast, 2) = LeftFS(lvLast, 2) And ValFS(Mid(lvFileLast, 3)) > ValFS(Mid(lvLast, 3)) Then
                 lvMsg = "發票號碼設定落後於備份檔, 無法開立發票" & vbCrLf & "備份檔最後號碼:" & lvFileLast & ", 設定:" & lvLast
@@ -174,10 +171,10 @@ ErrorHandler:
     End Function
 
     Private Function CountFiles(ByVal psDir As String, ByVal piHours As Integer) As Integer
-        If Not Directory.Exists(psDir) Then Return 0
+        If Not IO.Directory.Exists(psDir) Then Return 0
         Dim lvCount As Integer = 0
-        For Each lvFile As String In Directory.GetFiles(psDir, "*.txt")
-            If File.GetLastWriteTime(lvFile) <= Now.AddHours(-piHours) Then lvCount += 1
+        For Each lvFile As String In IO.Directory.GetFiles(psDir, "*.txt")
+            If IO.File.GetLastWriteTime(lvFile) <= Now.AddHours(-piHours) Then lvCount += 1
         Next
         Return lvCount
     End Function
@@ -186,8 +183,8 @@ ErrorHandler:
     ''' The next number kept in invLast.txt (its first line); "" when there is no file.
     ''' </summary>
     Public Function GetInvLast(ByVal psFile As String) As String
-        If Not File.Exists(psFile) Then Return ""
-        Dim lvLines() As String = File.ReadAllLines(psFile)
+        If Not IO.File.Exists(psFile) Then Return ""
+        Dim lvLines() As String = IO.File.ReadAllLines(psFile)
         If lvLines.Length = 0 Then Return ""
         Return Trim(lvLines(0))
     End Function
@@ -199,7 +196,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
         Dim lvText As String = psNext & vbCrLf & psLast & vbCrLf
         If psMemo <> "" Then lvText = lvText & psMemo & vbCrLf
-        File.WriteAllText(psFile, lvText)
+        IO.File.WriteAllText(psFile, lvText)
         Return True
 ErrorHandler:
         ErrorSave("WriteInvLast", "")
@@ -212,12 +209,12 @@ ErrorHandler:
     ''' </summary>
     Public Function WriteInvE(ByVal psInvData As String, ByVal plsItems As List(Of String), ByVal psFile As String) As Boolean
         On Error GoTo ErrorHandler
-        Dim sb As New StringBuilder
+        Dim sb As New System.Text.StringBuilder
         sb.Append(psInvData).Append(vbCrLf)
         For Each lvItem As String In plsItems
             sb.Append(lvItem).Append(vbCrLf)
         Next
-        File.WriteAllText(psFile, sb.ToString)
+        IO.File.WriteAllText(psFile, sb.ToString)
         Return True
 ErrorHandler:
         ErrorSave("WriteInvE", "")

@@ -1,5 +1,3 @@
-Imports System.Text
-
 ''' <summary>
 ''' Receipt, refund slip and kitchen/order/pack tickets on the ESC/POS printers. Every print reads
 ''' the saved OCHECK/ORDERI rows and sends Big5 text to the named port through PortOpen/PortPut.
@@ -12,7 +10,7 @@ Public Class frmTM88
     ' character is two bytes in Big5 and takes two columns, so widths are counted in bytes.
     Private Const WIDTH_80 As Integer = 42
     Private Const WIDTH_58 As Integer = 32
-    Private Shared ReadOnly mEnc As Encoding = Encoding.GetEncoding(950)
+    Private Shared ReadOnly mEnc As System.Text.Encoding = System.Text.Encoding.GetEncoding(950)
 
     Friend Const ESC_INIT As String = ChrW(27) & "@"
     Friend Const ESC_BIG As String = ChrW(29) & "!" & ChrW(17)
@@ -48,7 +46,7 @@ Public Class frmTM88
     ''' Refund slip: the amount owed to the customer and the message that explains it.
     ''' </summary>
     Public Sub AVM_RefundNote(ByVal piAmt As Integer, ByVal psMsg As String, ByVal psPort As String)
-        Dim sb As New StringBuilder
+        Dim sb As New System.Text.StringBuilder
         sb.Append(ESC_BIG).Append("退款憑單").Append(vbLf).Append(ESC_NORMAL)
         sb.Append("日期: ").Append(Format(Now, "yyyy/MM/dd HH:mm:ss")).Append(vbLf)
         sb.Append(New String("-"c, WIDTH_80)).Append(vbLf)
@@ -92,7 +90,7 @@ Public Class frmTM88
             GoTo ExitProc
         End If
         Dim oCheck As New OCHECK(rs)
-        Dim sb As New StringBuilder
+        Dim sb As New System.Text.StringBuilder
         If psHead <> "" Then sb.Append(psHead).Append(vbLf)
         sb.Append(ESC_BIG).Append("交易明細").Append(vbLf).Append(ESC_NORMAL)
         sb.Append("單號: ").Append(oCheck.CheckNo).Append(vbLf)
@@ -143,7 +141,7 @@ ErrorHandler:
         End If
         If rs.EOF Then Exit Sub
 
-        Dim sb As New StringBuilder
+        Dim sb As New System.Text.StringBuilder
         Dim lvTotal As Decimal = 0
         Dim oItem As New ORDERI(rs)
         sb.Append(ESC_BIG).Append(psTitle).Append(vbLf)
@@ -208,6 +206,6 @@ ErrorHandler:
     ''' Runs a query whose values are passed as parameters (in the order of the ? marks).
     ''' </summary>
     Friend Shared Function OpenRS(ByVal psSQL As String, ByVal ParamArray pArgs() As Object) As FitsRS
-        Return goFC.Execute(psSQL, pArgs)
+        Return goFC.Query(psSQL, pArgs)
     End Function
 End Class

@@ -1,12 +1,10 @@
-Imports System.Text
+' Stand-in for the POS's invoice module (BKInvoice), which the kiosk calls when it does not print
+' the e-invoice itself. PrintInv takes the check CheckNo from the database whose connection string
+' fmList leaves in the registry (ID_KIT\ADOCntStr\AP7), gives it the next number of BK3\IP
+' (NextInvNo, up to MaxInvNo), records it in INVOICE and prints it on BK3\IP\InvPrintPort (ESC/POS,
+' Big5). ErrorMsg tells why when it returns False. Below it, FitsConnection.Query: the query with
+' bound values that it and the program's receipts and invoice checks run.
 
-''' <summary>
-''' Stand-in for the POS's invoice module (BKInvoice), which the kiosk calls when it does not print
-''' the e-invoice itself. PrintInv takes the check CheckNo from the database whose connection
-''' string fmList leaves in the registry (ID_KIT\ADOCntStr\AP7), gives it the next number of
-''' BK3\IP (NextInvNo, up to MaxInvNo), records it in INVOICE and prints it on BK3\IP\InvPrintPort
-''' (ESC/POS, Big5). ErrorMsg tells why when it returns False.
-''' </summary>
 Public Class BKInvoice
     Public Property CheckNo As String = ""
     Public Property BNo As String = ""
@@ -77,7 +75,7 @@ Public Class BKInvoice
                 SaveSetting("BK3", "IP", "NextInvNo", Left(lvNo, 2) & Format(CLng(Mid(lvNo, 3)) + 1, "00000000"))
             End If
 
-            Dim sb As New StringBuilder
+            Dim sb As New System.Text.StringBuilder
             sb.Append(ChrW(27)).Append("@").Append(ChrW(29)).Append("!").Append(ChrW(17))
             sb.Append("電子發票證明聯").Append(vbLf)
             sb.Append(Left(lvNo, 2)).Append("-").Append(Mid(lvNo, 3)).Append(vbLf).Append(ChrW(29)).Append("!").Append(ChrW(0))
@@ -100,7 +98,7 @@ Public Class BKInvoice
                 ErrorMsg = "發票機無法連線:" & lvPort & " (發票號碼 " & lvNo & " 已開立)"
                 Return False
             End If
-            Dim lvOK As Boolean = FitsVBUtility.bmBase.PortPut(lvPtr, Encoding.GetEncoding(950).GetBytes(sb.ToString))
+            Dim lvOK As Boolean = FitsVBUtility.bmBase.PortPut(lvPtr, System.Text.Encoding.GetEncoding(950).GetBytes(sb.ToString))
             FitsVBUtility.bmBase.PortClose(lvPtr)
             If Not lvOK Then ErrorMsg = "發票機寫入錯誤:" & lvPort
             Return lvOK
@@ -111,6 +109,16 @@ Public Class BKInvoice
     End Function
 
     Private Shared Function OpenRS(ByVal fc As FitsAPI.FitsConnection, ByVal psSQL As String, ByVal ParamArray pArgs() As Object) As FitsAPI.FitsRS
-        Return fc.Execute(psSQL, pArgs)
+        Return fc.Query(psSQL, pArgs)
     End Function
 End Class
+
+Namespace FitsAPI
+    ' The query with values bound to its ? marks, which the receipts, the invoice functions and
+    ' BKInvoice run (the FitsAPI stand-in keeps it internal as Run).
+    Partial Public Class FitsConnection
+        Public Function Query(ByVal psSQL As String, ByVal ParamArray paValues() As Object) As FitsRS
+            Return New FitsRS(Run(psSQL, paValues))
+        End Function
+    End Class
+End Namespace
