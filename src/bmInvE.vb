@@ -19,8 +19,8 @@ Module bmInvE
         Dim lvDir As String = GetSetting("BK3", "IP", "InvE_Dir")
         If lvDir = "" Then Exit Sub
         If DirExists(lvDir) = False Then Exit Sub
-        IO.Directory.CreateDirectory(AddBackslash(lvDir, "\") & "ADD")
-        IO.Directory.CreateDirectory(AddBackslash(lvDir, "\") & "ERR")
+        IO.Directory.CreateDirectory(FSPath(AddBackslash(lvDir, "\") & "ADD"))
+        IO.Directory.CreateDirectory(FSPath(AddBackslash(lvDir, "\") & "ERR"))
         Exit Sub
 ErrorHandler:
         ErrorSave("Create_InvE", "")
@@ -72,8 +72,8 @@ ErrorHandler:
         Dim lvNext As String = GetSetting("BK3", "IP", "NextInvNo")
         Dim lvLast As String = GetSetting("BK3", "IP", "LastInvNo")
         Dim lvMsg As String
-        If IO.File.Exists(lvFile) Then
-            Dim lvLines() As String = IO.File.ReadAllLines(lvFile)
+        If IO.File.Exists(FSPath(lvFile)) Then
+            Dim lvLines() As String = IO.File.ReadAllLines(FSPath(lvFile))
             Dim lvFileLast As String = If(lvLines.Length > 1, Trim(lvLines(1)), "")
             If lvFileLast <> "" And LeftFS(lvFileLast, 2) = LeftFS(lvLast, 2) And ValFS(Mid(lvFileLast, 3)) > ValFS(Mid(lvLast, 3)) Then
                 lvMsg = "發票號碼設定落後於備份檔, 無法開立發票" & vbCrLf & "備份檔最後號碼:" & lvFileLast & ", 設定:" & lvLast
@@ -171,9 +171,9 @@ ErrorHandler:
     End Function
 
     Private Function CountFiles(ByVal psDir As String, ByVal piHours As Integer) As Integer
-        If Not IO.Directory.Exists(psDir) Then Return 0
+        If Not IO.Directory.Exists(FSPath(psDir)) Then Return 0
         Dim lvCount As Integer = 0
-        For Each lvFile As String In IO.Directory.GetFiles(psDir, "*.txt")
+        For Each lvFile As String In IO.Directory.GetFiles(FSPath(psDir), "*.txt")
             If IO.File.GetLastWriteTime(lvFile) <= Now.AddHours(-piHours) Then lvCount += 1
         Next
         Return lvCount
@@ -183,8 +183,8 @@ ErrorHandler:
     ''' The next number kept in invLast.txt (its first line); "" when there is no file.
     ''' </summary>
     Public Function GetInvLast(ByVal psFile As String) As String
-        If Not IO.File.Exists(psFile) Then Return ""
-        Dim lvLines() As String = IO.File.ReadAllLines(psFile)
+        If Not IO.File.Exists(FSPath(psFile)) Then Return ""
+        Dim lvLines() As String = IO.File.ReadAllLines(FSPath(psFile))
         If lvLines.Length = 0 Then Return ""
         Return Trim(lvLines(0))
     End Function
@@ -196,7 +196,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
         Dim lvText As String = psNext & vbCrLf & psLast & vbCrLf
         If psMemo <> "" Then lvText = lvText & psMemo & vbCrLf
-        IO.File.WriteAllText(psFile, lvText)
+        IO.File.WriteAllText(FSPath(psFile), lvText)
         Return True
 ErrorHandler:
         ErrorSave("WriteInvLast", "")
@@ -214,7 +214,7 @@ ErrorHandler:
         For Each lvItem As String In plsItems
             sb.Append(lvItem).Append(vbCrLf)
         Next
-        IO.File.WriteAllText(psFile, sb.ToString)
+        IO.File.WriteAllText(FSPath(psFile), sb.ToString)
         Return True
 ErrorHandler:
         ErrorSave("WriteInvE", "")
