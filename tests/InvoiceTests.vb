@@ -68,7 +68,7 @@ Public MustInherit Class InvoiceFixture
     End Sub
 End Class
 
-<Collection("Registry")>
+<Collection("WorkDir")>
 Public Class ReceiptTests
     Inherits InvoiceFixture
 
@@ -94,7 +94,7 @@ Public Class ReceiptTests
     End Sub
 End Class
 
-<Collection("Registry")>
+<Collection("WorkDir")>
 Public Class BKInvoiceTests
     Inherits InvoiceFixture
     Public Sub New()
@@ -144,7 +144,7 @@ Public Class BKInvoiceTests
     End Sub
 End Class
 
-<Collection("Registry")>
+<Collection("WorkDir")>
 Public Class InvNumberTests
     Inherits InvoiceFixture
 
