@@ -16,13 +16,14 @@ Public Class BKInvoice
 
     Public Function PrintInv() As Boolean
         ErrorMsg = ""
+        Dim fc As FitsAPI.FitsConnection = Nothing
         Try
             Dim lvCnt As String = GetSetting("ID_KIT", "ADOCntStr", "AP7")
             If lvCnt = "" Then
                 ErrorMsg = "沒有資料庫連線設定"
                 Return False
             End If
-            Dim fc As New FitsAPI.FitsConnection(lvCnt)
+            fc = New FitsAPI.FitsConnection(lvCnt)
             If Not fc.IsOpen() Then
                 ErrorMsg = "資料庫無法連線"
                 Return False
@@ -105,6 +106,8 @@ Public Class BKInvoice
         Catch ex As Exception
             ErrorMsg = ex.Message
             Return False
+        Finally
+            If fc IsNot Nothing AndAlso fc.IsOpen() Then CType(fc, ADODB.Connection).Close()
         End Try
     End Function
 
