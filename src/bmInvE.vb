@@ -62,8 +62,8 @@ ErrorHandler:
 
     ''' <summary>
     ''' invLast.txt in psDir keeps the numbers beside the registry. Missing, it is written from the
-    ''' registry. When its last number is past the registry's LastInvNo (the registry was set
-    ''' back), numbers would be issued twice: False with a message. Otherwise it is brought up
+    ''' registry. When its last number is past the registry's LastInvNo, or the registry has none
+    ''' (the registry was set back or lost), numbers would be issued twice: False with a message. Otherwise it is brought up
     ''' to the registry.
     ''' </summary>
     Public Function CheckInvBackupData(ByVal psDir As String) As Boolean
@@ -75,7 +75,7 @@ ErrorHandler:
         If IO.File.Exists(FSPath(lvFile)) Then
             Dim lvLines() As String = IO.File.ReadAllLines(FSPath(lvFile))
             Dim lvFileLast As String = If(lvLines.Length > 1, Trim(lvLines(1)), "")
-            If lvFileLast <> "" And LeftFS(lvFileLast, 2) = LeftFS(lvLast, 2) And ValFS(Mid(lvFileLast, 3)) > ValFS(Mid(lvLast, 3)) Then
+            If lvFileLast <> "" And (lvLast = "" Or (LeftFS(lvFileLast, 2) = LeftFS(lvLast, 2) And ValFS(Mid(lvFileLast, 3)) > ValFS(Mid(lvLast, 3)))) Then
                 lvMsg = "發票號碼設定落後於備份檔, 無法開立發票" & vbCrLf & "備份檔最後號碼:" & lvFileLast & ", 設定:" & lvLast
                 WriteLog("CheckInvBackupData:" & lvMsg)
                 frmMsg.ShowMsg(lvMsg, "", False)
