@@ -63,8 +63,8 @@ ErrorHandler:
     ''' <summary>
     ''' invLast.txt in psDir keeps the numbers beside the registry. Missing, it is written from the
     ''' registry. When its last number is past the registry's LastInvNo, or the registry has none
-    ''' (the registry was set back or lost), numbers would be issued twice: False with a message. Otherwise it is brought up
-    ''' to the registry.
+    ''' (the registry was set back or lost), numbers would be issued twice: False with a message.
+    ''' Otherwise it is brought up to the registry.
     ''' </summary>
     Public Function CheckInvBackupData(ByVal psDir As String) As Boolean
         On Error GoTo ErrorHandler
