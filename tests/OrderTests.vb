@@ -1,0 +1,100 @@
+' Rules the ordering jobs rest on, through the program's own code over a fresh BKSQL database.
+<Collection("WorkDir")>
+Public Class OrderTests
+
+    Public Sub New()
+        FitsDB.goFC = New FitsConnection(TestCntStr(NewTestDb()))
+        gOPDate = Format(Now, "yyyy/MM/dd")
+        For Each s In {"INSERT INTO MENUTYPE (TypeNo, TypeName, Price1Cap, Price2Cap, Discount) VALUES (1, 'N', 'L', 'S', 90), (2, 'SET', '', '', 0)",
+                       "INSERT INTO MENUITEM (TypeNo, ItemNo, ItemName, ItemType, Price1, Price2, Price3, KPType, ItemCode, AvailQty, AvailTime, CtrlFlag, Remark, OpenCode) VALUES " &
+                       "(1, 1, 'Beef', '', 125, 100, 0.01, '', 'A1', 0, '', '', '', ''), (1, 2, 'Plain', '', 0.01, 50, 0.01, '', 'A2', 0, '', '', '', ''), " &
+                       "(2, 1, 'SetA', 'S1', 200, 0.01, 0.01, '', 'S1', 0, '', '1', '', ''), " &
+                       "(1101, 1, 'Tea', '', 0, 0, 0, '', 'Y', 0, '', 'LV1', 'SetA', ''), (1101, 2, 'Cola', '', 0, 0, 0, '', 'G', 0, '', 'LV1', 'SetA', ''), " &
+                       "(1101, 1, 'Fries', '', 0, 0, 0, '', 'Y', 0, '', 'LV2', 'SetA', '')"}
+            FitsDB.goFC.Run(s)
+        Next
+    End Sub
+
+    ' Answers the dialogs that open while pAct runs: OK on the item form, any message box closed.
+    Private Shared Sub WithDialogs(ByVal pAct As Action)
+        Dim t As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms
+                                   If Not f.Visible OrElse Not f.Modal Then Continue For
+                                   If TypeOf f Is AVM03.fmItem Then
+                                       CType(f.Controls.Find("cmdOK", True)(0), Windows.Forms.Button).PerformClick()
+                                   Else
+                                       f.Close()
+                                   End If
+                                   Exit For
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            pAct()
+        Finally
+            t.Stop()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Order_TypeDiscountPriceLevelAndCheckNumber()
+        Dim oList = AVM03.My.MyProject.Forms.fmList
+        Dim oGrid = AVM03.My.MyProject.Forms.fmAVM03.fgTmp
+        oList.fgTmp.Rows = 1
+        WithDialogs(Sub()
+                        oList.AddOrderTmp(1, "Beef", oGrid)
+                        oList.AddOrderTmp(1, "Plain", oGrid)
+                    End Sub)
+        Assert.Equal(3, oList.fgTmp.Rows)
+        Assert.Equal("113", oList.fgTmp(1, AVM03.fmList.FGTMP_Price) & "")       '125 at 90%, half up
+        Assert.Equal("1", oList.fgTmp(1, AVM03.fmList.FGTMP_PriceType) & "")
+        Assert.Equal("45", oList.fgTmp(2, AVM03.fmList.FGTMP_Price) & "")        'price 1 unused: level 2
+        Assert.Equal("2", oList.fgTmp(2, AVM03.fmList.FGTMP_PriceType) & "")
+
+        AVM03.bmAVM.msTblName = "T" : AVM03.bmAVM.msTblNo = "1" : AVM03.bmAVM.msAreaNo = "1"
+        AVM03.bmBK3.gPOSID = "P07" : AVM03.bmBK3.gvNoByDate = "20261215"
+        Dim bSaved As Boolean
+        WithDialogs(Sub() bSaved = oList.SaveOrderCheck() AndAlso oList.SaveOrderCheck())
+        Assert.True(bSaved)
+        Dim lRs = FitsDB.goFC.Execute("SELECT CheckNo, CheckAmt FROM OCHECK ORDER BY CheckNo", 0)
+        Assert.Equal("261215070001", lRs("CheckNo") & "")                        'date, POS, sequence
+        Assert.Equal(158, CInt(lRs("CheckAmt")))
+        lRs.MoveNext()
+        Assert.Equal("261215070002", lRs("CheckNo") & "")
+        Assert.Equal("2", FitsDB.goFC.Execute("SELECT COUNT(*) AS n FROM ORDERI", 0)("n") & "")   'items saved once
+    End Sub
+
+    <Fact>
+    Public Sub OrderTime_WindowAndWeekday()
+        Dim oList = AVM03.My.MyProject.Forms.fmList
+        Dim h = Now.Hour
+        Dim r1, r2, r3, r4 As Boolean
+        WithDialogs(Sub()
+                        r1 = oList.OrderTimeCheck(Format((h + 23) Mod 24, "00") & "00-" & Format((h + 1) Mod 24, "00") & "59")
+                        r2 = oList.OrderTimeCheck(Format((h + 2) Mod 24, "00") & "00-" & Format((h + 3) Mod 24, "00") & "00")
+                        r3 = oList.OrderTimeCheck("[DC]" & Weekday(Now, FirstDayOfWeek.Monday))
+                        r4 = oList.OrderTimeCheck("[DC]" & (Weekday(Now, FirstDayOfWeek.Monday) Mod 7) + 1)
+                    End Sub)
+        Assert.True(r1)         'also across midnight
+        Assert.False(r2)
+        Assert.True(r3)
+        Assert.False(r4)
+    End Sub
+
+    <Fact>
+    Public Sub SetMeal_LevelLimitScalesWithSets()
+        Dim oSet As New AVM03.S1Set("2", "SetA")
+        Assert.Equal(1, oSet.DisplayItems)                                       'one choice level shown
+        oSet.NextLevel()
+        Dim oLV = oSet.CurrentLevel
+        Assert.Equal(AVM03.CompareResult.equal, oLV.CheckQty(1))                 'limit 1 a set
+        oLV.OrderItems(0).Qty = 1
+        Dim r As AVM03.CompareResult
+        WithDialogs(Sub() r = oLV.CheckQty(1))
+        Assert.Equal(AVM03.CompareResult.big, r)
+        oSet.Qty = 2
+        Assert.Equal(AVM03.CompareResult.equal, oLV.CheckQty(1))
+        Assert.Equal(AVM03.CompareResult.small, oLV.CheckQty(0))
+    End Sub
+End Class
