@@ -38,6 +38,15 @@ Public Class OrderTests
     End Sub
 
     <Fact>
+    Public Sub Welcome_DineInTakesItsTableAndOpensTheMenu()
+        Dim oW = AVM03.My.MyProject.Forms.fmWelcome
+        CType(oW.Controls.Find("cmdTblType1", True)(0), Windows.Forms.Button).PerformClick()
+        Assert.Equal("88", AVM03.bmAVM.msTblNo)
+        Assert.True(AVM03.My.MyProject.Forms.fmAVM03.Visible)
+        Assert.False(oW.Visible)
+    End Sub
+
+    <Fact>
     Public Sub Order_TypeDiscountPriceLevelAndCheckNumber()
         Dim oList = AVM03.My.MyProject.Forms.fmList
         Dim oGrid = AVM03.My.MyProject.Forms.fmAVM03.fgTmp
