@@ -64,9 +64,9 @@ Err_Exit:
 
         goFC.BeginTrans()
         lbTrans = True
-        goFC.Run("DELETE FROM ORDERI WHERE OrderDate < ?", lsDate)
-        goFC.Run("DELETE FROM ORDERH WHERE OrderDate < ?", lsDate)
-        goFC.Run("DELETE FROM OCHECK WHERE CheckDate < ?", lsDate)
+        goFC.Query("DELETE FROM ORDERI WHERE OrderDate < ?", lsDate)
+        goFC.Query("DELETE FROM ORDERH WHERE OrderDate < ?", lsDate)
+        goFC.Query("DELETE FROM OCHECK WHERE CheckDate < ?", lsDate)
         goFC.CommitTrans()
         lbTrans = False
         goFC.SetParamValue("AVM_ClearDate", lsToday)

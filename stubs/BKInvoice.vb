@@ -2,8 +2,7 @@
 ' the e-invoice itself. PrintInv takes the check CheckNo from the database whose connection string
 ' fmList leaves in the registry (ID_KIT\ADOCntStr\AP7), gives it the next number of BK3\IP
 ' (NextInvNo, up to MaxInvNo), records it in INVOICE and prints it on BK3\IP\InvPrintPort (ESC/POS,
-' Big5). ErrorMsg tells why when it returns False. Below it, FitsConnection.Query: the query with
-' bound values that it and the program's receipts and invoice checks run.
+' Big5). ErrorMsg tells why when it returns False.
 
 Public Class BKInvoice
     Public Property CheckNo As String = ""
@@ -116,12 +115,3 @@ Public Class BKInvoice
     End Function
 End Class
 
-Namespace FitsAPI
-    ' The query with values bound to its ? marks, which the receipts, the invoice functions and
-    ' BKInvoice run (the FitsAPI stand-in keeps it internal as Run).
-    Partial Public Class FitsConnection
-        Public Function Query(ByVal psSQL As String, ByVal ParamArray paValues() As Object) As FitsRS
-            Return New FitsRS(Run(psSQL, paValues))
-        End Function
-    End Class
-End Namespace

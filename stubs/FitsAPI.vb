@@ -37,8 +37,13 @@ Namespace FitsAPI
             Return New FitsRS(mCnn.Execute(psSQL))
         End Function
 
-        Public Function Run(ByVal psSQL As String, ByVal ParamArray paValues() As Object) As ADODB.Recordset
+        Friend Function Run(ByVal psSQL As String, ByVal ParamArray paValues() As Object) As ADODB.Recordset
             Return mCnn.Run(psSQL, paValues)
+        End Function
+
+        ''' <summary>Runs psSQL with paValues bound to its ? marks.</summary>
+        Public Function Query(ByVal psSQL As String, ByVal ParamArray paValues() As Object) As FitsRS
+            Return New FitsRS(Run(psSQL, paValues))
         End Function
 
         Public Function Param(ByVal psName As String, ByVal psDefault As String) As String

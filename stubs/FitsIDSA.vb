@@ -25,8 +25,8 @@ Namespace FitsIDSA
         End Function
 
         Private Sub cmdOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdOK.Click
-            Dim lRs = moFC.Run("SELECT Passwd FROM USERS WHERE UserID = ?", txtUserID.Text)
-            If Not lRs.EOF AndAlso lRs(0).Value & "" = txtPasswd.Text Then
+            Dim lRs = moFC.Query("SELECT Passwd FROM USERS WHERE UserID = ?", txtUserID.Text)
+            If Not lRs.EOF AndAlso lRs(0) & "" = txtPasswd.Text Then
                 Me.DialogResult = DialogResult.OK
             Else
                 Me.DialogResult = DialogResult.Abort

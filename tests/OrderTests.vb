@@ -11,7 +11,7 @@ Public Class OrderTests
                        "(2, 1, 'SetA', 'S1', 200, 0.01, 0.01, '', 'S1', 0, '', '1', '', ''), " &
                        "(1101, 1, 'Tea', '', 0, 0, 0, '', 'Y', 0, '', 'LV1', 'SetA', ''), (1101, 2, 'Cola', '', 0, 0, 0, '', 'G', 0, '', 'LV1', 'SetA', ''), " &
                        "(1101, 1, 'Fries', '', 0, 0, 0, '', 'Y', 0, '', 'LV2', 'SetA', '')"}
-            FitsDB.goFC.Run(s)
+            FitsDB.goFC.Query(s)
         Next
     End Sub
 
