@@ -19,6 +19,13 @@ Partial Class fmAvmMsg
     Private Sub ModalHide_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
         EndModalByHide(Me)
     End Sub
+
+    ' Shown also without ShowDialog (ShowMsg), it stays among the open forms when hidden, and Mono's
+    ' ShowDialog of another form disables it there (Windows disables only the visible ones); then
+    ' its own ShowDialog (ShowWait) fails: hidden, it stays enabled.
+    Private Sub ModalHide_EnabledChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.EnabledChanged
+        If Not Visible AndAlso Not Enabled Then Enabled = True
+    End Sub
 End Class
 
 Partial Class fmItem

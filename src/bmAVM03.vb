@@ -823,6 +823,7 @@ L1:
         lCmdHD(2) = &H7
         ReDim lTmpCmd1(-1)
         lTmpCmd1 = lCmdHD
+        moCRC = New HurcoCRC.CRC16CCITT(HurcoCRC.CRC16CCITT.InitialCRCValue.NonZero1)
         lRetCheckSum = moCRC.ComputeCheckSumBytes(lTmpCmd1)
         Dim lCmd() As Byte = {&H5A, &H80, &H1, &H7, &H12, &H2}    'Request ID
         ReDim lByte(10)

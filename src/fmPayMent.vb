@@ -264,6 +264,7 @@ ErrorHandler:
         mvCarrierType = "0"
         lblCarrierCode.Text = ""
         lblInvBNo.Text = ""
+        cmdCashPay.Visible = True
         fmList.ACCEPT_BILL = 0
         fmList.ACCEPT_COIN = 0
         fmList.PAY_BILL = 0
