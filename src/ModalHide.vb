@@ -26,6 +26,12 @@ Partial Class fmAvmMsg
     Private Sub ModalHide_EnabledChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.EnabledChanged
         If Not Visible AndAlso Not Enabled Then Enabled = True
     End Sub
+
+    ' Shown without ShowDialog (ShowMsg) over the modal payment screen, it goes under that in the
+    ' window manager's stack: on top, as Windows puts a newly shown form.
+    Private Sub ModalHide_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+        TopMost = True
+    End Sub
 End Class
 
 Partial Class fmItem
