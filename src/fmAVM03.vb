@@ -801,17 +801,17 @@ ErrHand:
 
     Private Sub cmdItemNote_Click(sender As Object, e As EventArgs) Handles cmdItemNote.Click
         On Error GoTo ErrHand
-        Dim liRow As Integer, lsMsg As String = ""
+        Dim liRow As Integer, lsMsg As String = "", lsAddPrice As String = ""
         gsTime = Now()
         liRow = fmList.getFGTmpRow()
         ' Row 0 is the header, so a note needs a selected order row of 1 or more.
         If liRow < 1 Then
             Exit Sub
         Else
-            If fmItemNote.ShowForm(miTypeNo, lsMsg, "", "") = False Then
+            If fmItemNote.ShowForm(miTypeNo, lsMsg, lsAddPrice, "") = False Then
                 GoTo ExitPoint
             Else
-                fmList.SetItemNote(lsMsg)
+                fmList.SetItemNote(lsMsg, lsAddPrice)
             End If
         End If
 ExitPoint:

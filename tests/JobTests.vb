@@ -1,0 +1,150 @@
+' The jobs of their own: the start as a process, clearing the order, item notes with their
+' charge, the staff exit behind the login.
+<Collection("WorkDir")>
+Public Class JobTests
+
+    Public Sub New()
+        FitsDB.goFC = New FitsConnection(TestCntStr(NewTestDb()))
+        gOPDate = Format(Now, "yyyy/MM/dd")
+        FitsDB.goFC.Query("INSERT INTO MENUTYPE (TypeNo, TypeName, Remark, Discount) VALUES (1, 'N', '', 0)")
+        FitsDB.goFC.Query("INSERT INTO MENUITEM (TypeNo, ItemNo, ItemName, ItemType, Price1, Price2, Price3, KPType, ItemCode, AvailQty, AvailTime, CtrlFlag, Remark, OpenCode) " &
+                          "VALUES (1, 1, 'Beef', '', 100, 0.01, 0.01, '', 'A1', 0, '', '', '', '')")
+        FitsDB.goFC.Query("INSERT INTO MENUNOTE (TypeNo, ListNo, ItemNote, Remark) VALUES (1, 1, 'Egg', '10'), (1, 2, 'Spicy', '')")
+    End Sub
+
+    ' Runs pAct while a timer hands each modal dialog it opens to pAnswer.
+    Private Shared Sub Answering(ByVal pAnswer As Action(Of Windows.Forms.Form), ByVal pAct As Action)
+        Dim t As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms
+                                   If f.Visible AndAlso f.Modal Then pAnswer(f) : Exit For
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            pAct()
+        Finally
+            t.Stop()
+        End Try
+    End Sub
+
+    ' A click as the user makes it, also on controls the designer keeps hidden.
+    Private Shared Sub Tap(ByVal pCtl As Windows.Forms.Control)
+        GetType(Windows.Forms.Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(pCtl, {EventArgs.Empty})
+    End Sub
+
+    Private Shared Sub OrderBeef()
+        Answering(Sub(f) Tap(f.Controls.Find("cmdOK", True)(0)),
+                  Sub() AVM03.My.MyProject.Forms.fmList.AddOrderTmp(1, "Beef", AVM03.My.MyProject.Forms.fmAVM03.fgTmp))
+    End Sub
+
+    <Fact>
+    Public Sub Start_ReachesWelcomeAfterItsStartUpWork()
+        Dim lsTmp = IO.Path.Combine(IO.Path.GetTempPath(), "avm03_" & Guid.NewGuid().ToString("N"))
+        Dim lsExe = IO.Path.Combine(lsTmp, "EXE"), lsIni = IO.Path.Combine(lsTmp, "DAT", "AP7.ini")
+        IO.Directory.CreateDirectory(lsExe) : IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(lsIni))
+        For Each f In IO.Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
+            Dim n = IO.Path.GetFileName(f)
+            If n.StartsWith("AVM03.exe") OrElse n = "stubs.dll" OrElse n.StartsWith("System.") OrElse n.EndsWith(".jpg") Then IO.File.Copy(f, IO.Path.Combine(lsExe, n))
+        Next
+        ' every port of the settings at a loopback port nobody listens on
+        IO.File.WriteAllText(lsIni, Text.RegularExpressions.Regex.Replace(IO.File.ReadAllText(IO.Path.Combine(SchemaDir, "..", "DAT", "AP7.ini")),
+            "127\.0\.0\.1:\d+", Function(m)
+                                     Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+                                     l.Start()
+                                     Dim n = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+                                     l.Stop()
+                                     Return "127.0.0.1:" & n
+                                 End Function))
+        Dim oFC As New FitsConnection(TestCntStr(NewTestDb("BKSQL", IO.Path.Combine(lsTmp, "DB"))))
+        NewTestDb("BK35MENU", IO.Path.Combine(lsTmp, "DB"))
+        oFC.Query("INSERT INTO OCHECK (CheckNo, CheckDate) VALUES ('old', ?), ('new', ?)", Format(Now.AddDays(-91), "yyyy/MM/dd"), Format(Now, "yyyy/MM/dd"))
+        ' the program's own registry default (work dir C:\APClient): a HOME of its own keeps other runs' settings out
+        Dim lsLog = "/APClient/AVM03_" & Format(Now, "yyyyMMdd") & ".log"
+        Dim lnFrom = If(IO.File.Exists(lsLog), New IO.FileInfo(lsLog).Length, 0L), lsNew = ""
+        Dim oPSI As New Diagnostics.ProcessStartInfo("mono", "AVM03.exe") With {.WorkingDirectory = lsExe, .UseShellExecute = False}
+        oPSI.EnvironmentVariables("MONO_IOMAP") = "all" : oPSI.EnvironmentVariables("HOME") = lsTmp
+        Dim oP = Diagnostics.Process.Start(oPSI)
+        Try
+            Dim sw = Diagnostics.Stopwatch.StartNew()
+            Do Until lsNew.Contains("AVM_ClearTxnData:") OrElse oP.HasExited OrElse sw.ElapsedMilliseconds > 30000
+                Threading.Thread.Sleep(100)
+                If IO.File.Exists(lsLog) Then
+                    Using s As New IO.FileStream(lsLog, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
+                        s.Position = lnFrom
+                        lsNew = New IO.StreamReader(s).ReadToEnd()
+                    End Using
+                End If
+            Loop
+            Assert.False(oP.HasExited)                                          'up, at the welcome screen
+            Assert.Contains("IDMENU connect OK", lsNew)
+            Assert.Contains("AVM_ClearTxnData:", lsNew)                         'logged after the welcome screen is shown
+            Assert.Contains(vbLf & "AVM=Y", IO.File.ReadAllText(lsIni))
+            Assert.Equal(Format(Now, "yyyy/MM/dd"), oFC.Param("OPDate", ""))
+            Assert.Equal("Y", oFC.Param("UseAVM", ""))
+            Assert.Equal("88,99", oFC.Execute("SELECT group_concat(TblNo) AS t FROM (SELECT TblNo FROM TBLINFO ORDER BY TblNo)", 0)("t") & "")
+            Assert.Equal("new", oFC.Execute("SELECT group_concat(CheckNo) AS c FROM OCHECK", 0)("c") & "")   'older than 90 days: gone
+        Finally
+            If Not oP.HasExited Then oP.Kill()
+            oP.WaitForExit()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ClearAll_EmptiesBothGridsAndTheTotal()
+        Dim oMenu = AVM03.My.MyProject.Forms.fmAVM03, oList = AVM03.My.MyProject.Forms.fmList
+        oList.fgTmp.Rows = 1 : oMenu.fgTmp.Rows = 1
+        OrderBeef()
+        Assert.Equal(2, oMenu.fgTmp.Rows)
+        Assert.Equal(100, oList.getTotal())
+        AVM03.bmAVM.msTblNo = "88"
+        oMenu.Show()
+        Tap(oMenu.cmdClearAll)
+        Assert.Equal(1, oMenu.fgTmp.Rows)
+        Assert.Equal(1, oList.fgTmp.Rows)
+        Assert.Equal(0, oList.getTotal())
+        Assert.Equal("", oList.lblSubTotal.Text)
+        Assert.Equal("", AVM03.bmAVM.msTblNo)                                   'the next customer picks again
+        Assert.False(oMenu.Visible)
+        Assert.True(AVM03.My.MyProject.Forms.fmWelcome.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub ItemNote_NoteAndItsChargeLandOnTheOrderRow()
+        Dim oMenu = AVM03.My.MyProject.Forms.fmAVM03, oList = AVM03.My.MyProject.Forms.fmList
+        oList.fgTmp.Rows = 1
+        OrderBeef()
+        GetType(AVM03.fmAVM03).GetField("miTypeNo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(oMenu, 1)   'type 1 tapped
+        Answering(Sub(f)
+                      For Each c As Windows.Forms.Control In CType(f, AVM03.fmItemNote).plItem.Controls
+                          If c.Text = "Egg" OrElse c.Text = "Spicy" Then CType(c, Windows.Forms.CheckBox).Checked = True
+                      Next
+                      Tap(CType(f, AVM03.fmItemNote).cmdOK)
+                  End Sub, Sub() Tap(oMenu.cmdItemNote))
+        Assert.Equal("Egg.Spicy", oList.fgTmp(1, AVM03.fmList.FGTMP_ItemNote) & "")
+        Assert.Equal("110", oList.fgTmp(1, AVM03.fmList.FGTMP_Price) & "")
+        Assert.Equal("110", oList.fgTmp(1, AVM03.fmList.FGTMP_Amt) & "")
+        Assert.Equal(110, oList.getTotal())
+    End Sub
+
+    <Fact>
+    Public Sub StaffExit_AsksTheLoginAndOnlyItsUserPasses()
+        goFC_IDMENU = New FitsConnection(TestCntStr(NewTestDb("BK35MENU")))
+        goFC_IDMENU.Query("INSERT INTO USERS VALUES ('01', 'Boss', '1234')")
+        Dim oW = AVM03.My.MyProject.Forms.fmWelcome, nAsked = 0, lsPwd = "9999"
+        Dim fAnswer = Sub(f As Windows.Forms.Form)
+                          nAsked += 1 : f.Controls.Find("txtUserID", True)(0).Text = "01" : f.Controls.Find("txtPasswd", True)(0).Text = lsPwd
+                          Tap(f.Controls.Find("cmdOK", True)(0))
+                      End Sub
+        Answering(fAnswer, Sub()
+                               Tap(oW.lblExitL) : Tap(oW.lblExitL) : Tap(oW.lblExitR)   'corners in a wrong order
+                           End Sub)
+        Assert.Equal(0, nAsked)
+        Answering(fAnswer, Sub() Tap(oW.lblExitL))                              'right corner then left: the login
+        Assert.Equal(1, nAsked)                                                 'wrong password: still running
+        lsPwd = "1234"
+        Dim bOK As Boolean
+        Answering(fAnswer, Sub() bOK = FitsIDSA.fmAPLogin.ShowLoginAVM(goFC_IDMENU, False))
+        Assert.True(bOK)
+    End Sub
+End Class
