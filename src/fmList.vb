@@ -1837,7 +1837,7 @@ ErrorHandler:
             oOrderH.AddNew(goFC)
         End If
 
-        oOrderI.OPDate = oOrderH.OPDate
+        oOrderI.OPDate = ""                  '未開發票: ProcInvoice 取 OPDate is NULL 的明細
         oOrderI.RefCheckNo = oOrderH.CheckNo
         oOrderI.OrderPID = oOrderH.OrderPID
         oOrderI.TblName = oOrderH.TblName
