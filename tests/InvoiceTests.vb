@@ -5,7 +5,7 @@
 ''' </summary>
 Public MustInherit Class InvoiceFixture
     Implements IDisposable
-    Private Shared ReadOnly Keys() As String = {"NextInvNo", "MaxInvNo", "LastInvNo", "UpdInvNo", "UpdMaxInvNo", "POS", "InvPrintPort", "InvE_Dir"}
+    Private Shared ReadOnly Keys() As String = {"NextInvNo", "MaxInvNo", "LastInvNo", "UpdInvNo", "UpdMaxInvNo", "POS", "InvPrintPort", "InvPrintType", "InvE_Dir"}
     Private ReadOnly mSaved As New Dictionary(Of String, String)
     Private ReadOnly mSavedCnt As String = GetSetting("ID_KIT", "ADOCntStr", "AP7")
     Public ReadOnly TmpDir As String

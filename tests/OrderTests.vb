@@ -16,7 +16,7 @@ Public Class OrderTests
     End Sub
 
     ' Answers the dialogs that open while pAct runs: OK on the item form, any message box closed.
-    Private Shared Sub WithDialogs(ByVal pAct As Action)
+    Friend Shared Sub WithDialogs(ByVal pAct As Action)
         Dim t As New Windows.Forms.Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
                                For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms
