@@ -1,6 +1,6 @@
 ' Replacement of the outside component C1SizerLight, written from the program's callers: when
 ' its host form is resized (the start-up sizes every form to the screen), it scales the form's
-' controls, and their fonts when ResizeFonts is on, in proportion to the change of client size.
+' controls (a grid's columns too), and their fonts when ResizeFonts is on, in proportion to the change of client size.
 
 Namespace C1.Win.C1Sizer
     Public Class C1SizerLight
@@ -77,6 +77,10 @@ Namespace C1.Win.C1Sizer
             For Each c As Control In parent.Controls
                 Dim ownFont = Not c.Font.Equals(parentFont) OrElse parent Is mForm
                 c.SetBounds(CInt(c.Left * sx), CInt(c.Top * sy), CInt(c.Width * sx), CInt(c.Height * sy))
+                Dim g = TryCast(c, C1.Win.C1FlexGrid.Classic.C1FlexGridClassic)
+                If g IsNot Nothing Then
+                    For k = 0 To g.Cols - 1 : g.ColWidth(k) = CInt(g.ColWidth(k) * sx) : Next
+                End If
                 If ResizeFonts AndAlso ownFont AndAlso sf <> 1 Then
                     c.Font = New Font(c.Font.FontFamily, CSng(c.Font.Size * sf), c.Font.Style, c.Font.Unit)
                 End If
