@@ -1,5 +1,5 @@
-' The jobs of their own: the start as a process, clearing the order, item notes with their
-' charge, the staff exit behind the login.
+' Jobs through the program's own code: the start (as a process), clearing the order, item notes
+' with their charge, the staff exit behind the login.
 <Collection("WorkDir")>
 Public Class JobTests
 
@@ -87,6 +87,7 @@ Public Class JobTests
         Finally
             If Not oP.HasExited Then oP.Kill()
             oP.WaitForExit()
+            IO.Directory.Delete(lsTmp, True)
         End Try
     End Sub
 
