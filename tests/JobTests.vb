@@ -67,7 +67,8 @@ Public Class JobTests
         Dim oP = Diagnostics.Process.Start(oPSI)
         Try
             Dim sw = Diagnostics.Stopwatch.StartNew()
-            Do Until lsNew.Contains("AVM_ClearTxnData:") OrElse oP.HasExited OrElse sw.ElapsedMilliseconds > 30000
+            Dim fDone = Function() lsNew.Contains("AP7Path=>" & lsExe) AndAlso lsNew.IndexOf("AVM_ClearTxnData:", lsNew.IndexOf("AP7Path=>" & lsExe)) > 0
+            Do Until fDone() OrElse oP.HasExited OrElse sw.ElapsedMilliseconds > 30000
                 Threading.Thread.Sleep(100)
                 If IO.File.Exists(lsLog) Then
                     Using s As New IO.FileStream(lsLog, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
@@ -78,7 +79,7 @@ Public Class JobTests
             Loop
             Assert.False(oP.HasExited)                                          'up, at the welcome screen
             Assert.Contains("IDMENU connect OK", lsNew)
-            Assert.Contains("AVM_ClearTxnData:", lsNew)                         'logged after the welcome screen is shown
+            Assert.True(fDone())                                                'this run logged its clearing after the welcome screen
             Assert.Contains(vbLf & "AVM=Y", IO.File.ReadAllText(lsIni))
             Assert.Equal(Format(Now, "yyyy/MM/dd"), oFC.Param("OPDate", ""))
             Assert.Equal("Y", oFC.Param("UseAVM", ""))
