@@ -1,5 +1,4 @@
 ''' <summary>The data layer (ADODB and FitsAPI stand-ins) against a database made from DB/BKSQL.sql.</summary>
-<Collection("WorkDir")>
 Public Class DataTests
     Private ReadOnly mFC As New FitsConnection(TestCntStr(NewTestDb()))
 

@@ -1,7 +1,6 @@
 ' A paid order saved by fmList (SaveOrderCheck, as the pay button calls it) issues its invoice:
 ' in AP7 mode (AP7\IP\InvE_AP7=Y) the e-invoice of ProcInvoice, otherwise through BKInvoice.
 ' The range AB00000050 ends with the order, so the waiting range AC takes over.
-<Collection("WorkDir")>
 Public Class InvoicePathTests
     Inherits InvoiceFixture
     Private ReadOnly mSavedAP7 As String = GetSetting("AP7", "IP", "InvE_AP7")

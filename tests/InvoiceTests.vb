@@ -68,7 +68,6 @@ Public MustInherit Class InvoiceFixture
     End Sub
 End Class
 
-<Collection("WorkDir")>
 Public Class ReceiptTests
     Inherits InvoiceFixture
 
@@ -94,7 +93,6 @@ Public Class ReceiptTests
     End Sub
 End Class
 
-<Collection("WorkDir")>
 Public Class BKInvoiceTests
     Inherits InvoiceFixture
     Public Sub New()
@@ -144,7 +142,6 @@ Public Class BKInvoiceTests
     End Sub
 End Class
 
-<Collection("WorkDir")>
 Public Class InvNumberTests
     Inherits InvoiceFixture
 

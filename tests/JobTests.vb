@@ -1,6 +1,5 @@
 ' Jobs through the program's own code: the start (as a process), clearing the order, item notes
 ' with their charge, the staff exit behind the login.
-<Collection("WorkDir")>
 Public Class JobTests
 
     Public Sub New()

@@ -1,5 +1,4 @@
 ' Rules the ordering jobs rest on, through the program's own code over a fresh BKSQL database.
-<Collection("WorkDir")>
 Public Class OrderTests
 
     Public Sub New()

@@ -1,6 +1,7 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 ''' <summary>
 ''' Shared test helper: fresh SQLite databases made from the schemas in DB\ (by the sqlite3 CLI),
-''' and the "WorkDir" collection for tests that change the working directory.
+''' and no test running beside another (they share the program's forms, globals and registry).
 ''' </summary>
 Public Module TestDb
     ''' <summary>The repository's DB folder (the tests run from EXE\).</summary>
@@ -28,7 +29,3 @@ Public Module TestDb
     End Function
 End Module
 
-''' <summary>Tests that change Environment.CurrentDirectory: run alone, not beside other classes.</summary>
-<CollectionDefinition("WorkDir", DisableParallelization:=True)>
-Public Class WorkDirCollection
-End Class

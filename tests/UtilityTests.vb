@@ -1,6 +1,5 @@
 ' Rules of the FitsVBUtility and HurcoCRC replacements that the program rests on.
 ' They change the globals gINIFile and gWorkDir: run alone.
-<Collection("WorkDir")>
 Public Class UtilityTests
 
     Private Shared Function TempIni() As String
