@@ -5,7 +5,7 @@
 ''' </summary>
 Public MustInherit Class InvoiceFixture
     Implements IDisposable
-    Private Shared ReadOnly Keys() As String = {"NextInvNo", "MaxInvNo", "LastInvNo", "UpdInvNo", "UpdMaxInvNo", "POS", "InvPrintPort", "InvE_Dir"}
+    Private Shared ReadOnly Keys() As String = {"NextInvNo", "MaxInvNo", "LastInvNo", "UpdInvNo", "UpdMaxInvNo", "POS", "InvPrintPort", "InvPrintType", "InvE_Dir"}
     Private ReadOnly mSaved As New Dictionary(Of String, String)
     Private ReadOnly mSavedCnt As String = GetSetting("ID_KIT", "ADOCntStr", "AP7")
     Public ReadOnly TmpDir As String
@@ -68,7 +68,6 @@ Public MustInherit Class InvoiceFixture
     End Sub
 End Class
 
-<Collection("WorkDir")>
 Public Class ReceiptTests
     Inherits InvoiceFixture
 
@@ -94,7 +93,6 @@ Public Class ReceiptTests
     End Sub
 End Class
 
-<Collection("WorkDir")>
 Public Class BKInvoiceTests
     Inherits InvoiceFixture
     Public Sub New()
@@ -144,7 +142,6 @@ Public Class BKInvoiceTests
     End Sub
 End Class
 
-<Collection("WorkDir")>
 Public Class InvNumberTests
     Inherits InvoiceFixture
 
