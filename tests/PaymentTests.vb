@@ -3,7 +3,6 @@
 ''' (EXE\DeviceSim.exe) started on free 127.0.0.1 ports of a test INI, a fresh BKSQL database and
 ''' a temporary printer folder. Money is typed on the stand-in's console.
 ''' </summary>
-<Collection("WorkDir")>
 Public Class PaymentTests
     Implements IDisposable
     Private Shared ReadOnly KP() As String = {"OrderPrinter", "OK_Printer", "OB_Printer", "PackPrinter"}
