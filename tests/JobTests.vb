@@ -11,22 +11,6 @@ Public Class JobTests
         FitsDB.goFC.Query("INSERT INTO MENUNOTE (TypeNo, ListNo, ItemNote, Remark) VALUES (1, 1, 'Egg', '10'), (1, 2, 'Spicy', '')")
     End Sub
 
-    ' Runs pAct while a timer hands each modal dialog it opens to pAnswer.
-    Private Shared Sub Answering(ByVal pAnswer As Action(Of Windows.Forms.Form), ByVal pAct As Action)
-        Dim t As New Windows.Forms.Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub()
-                               For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms
-                                   If f.Visible AndAlso f.Modal Then pAnswer(f) : Exit For
-                               Next
-                           End Sub
-        t.Start()
-        Try
-            pAct()
-        Finally
-            t.Stop()
-        End Try
-    End Sub
-
     ' A click as the user makes it, also on controls the designer keeps hidden.
     Private Shared Sub Tap(ByVal pCtl As Windows.Forms.Control)
         GetType(Windows.Forms.Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(pCtl, {EventArgs.Empty})

@@ -16,24 +16,13 @@ Public Class OrderTests
 
     ' Answers the dialogs that open while pAct runs: OK on the item form, any message box closed.
     Friend Shared Sub WithDialogs(ByVal pAct As Action)
-        Dim t As New Windows.Forms.Timer With {.Interval = 200}
-        AddHandler t.Tick, Sub()
-                               For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms
-                                   If Not f.Visible OrElse Not f.Modal Then Continue For
-                                   If TypeOf f Is AVM03.fmItem Then
-                                       CType(f.Controls.Find("cmdOK", True)(0), Windows.Forms.Button).PerformClick()
-                                   Else
-                                       f.Close()
-                                   End If
-                                   Exit For
-                               Next
-                           End Sub
-        t.Start()
-        Try
-            pAct()
-        Finally
-            t.Stop()
-        End Try
+        Answering(Sub(f)
+                      If TypeOf f Is AVM03.fmItem Then
+                          CType(f.Controls.Find("cmdOK", True)(0), Windows.Forms.Button).PerformClick()
+                      Else
+                          f.Close()
+                      End If
+                  End Sub, pAct)
     End Sub
 
     <Fact>

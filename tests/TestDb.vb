@@ -27,5 +27,22 @@ Public Module TestDb
     Public Function TestCntStr(ByVal psDbPath As String) As String
         Return "DRIVER=SQLite3 ODBC Driver;Database=" & psDbPath & ";"
     End Function
+
+    ' Runs pAct while a timer hands each modal dialog it opens to pAnswer.
+    Public Sub Answering(ByVal pAnswer As Action(Of Windows.Forms.Form), ByVal pAct As Action)
+        Dim t As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms
+                                   If f.Visible AndAlso f.Modal Then pAnswer(f) : Exit For
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            pAct()
+        Finally
+            t.Stop()
+        End Try
+    End Sub
+
 End Module
 
