@@ -1,5 +1,6 @@
-' Jobs through the program's own code: the start (as a process), clearing the order, item notes
-' with their charge, the staff exit behind the login.
+' Jobs through the program's own code: the start (as a process), browsing the menu's pages,
+' clearing the order, item notes with their charge, the staff exit behind the login, the
+' pre-order pickup.
 Public Class JobTests
 
     Public Sub New()
@@ -131,5 +132,51 @@ Public Class JobTests
         Dim bOK As Boolean
         Answering(fAnswer, Sub() bOK = FitsIDSA.fmAPLogin.ShowLoginAVM(goFC_IDMENU, False))
         Assert.True(bOK)
+    End Sub
+
+    <Fact>
+    Public Sub Menu_TypesAndItemsTurnPages()
+        Dim oMenu = AVM03.My.MyProject.Forms.fmAVM03
+        Dim lFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim lTypes = CType(GetType(AVM03.fmAVM03).GetField("mTypeButtonList", lFlags).GetValue(oMenu), List(Of Windows.Forms.Button))
+        Dim lItems = CType(GetType(AVM03.fmAVM03).GetField("mItemButtonList", lFlags).GetValue(oMenu), List(Of Windows.Forms.Button))
+        For t = 2 To lTypes.Count + 1
+            FitsDB.goFC.Query("INSERT INTO MENUTYPE (TypeNo, TypeName, Remark, Discount) VALUES (?, ?, '', 0)", t, "T" & t)
+        Next
+        For n = 2 To lItems.Count + 1
+            FitsDB.goFC.Query("INSERT INTO MENUITEM (TypeNo, ItemNo, ItemName, ItemType, Price1, Remark) VALUES (1, ?, ?, '', 10, '')", n, "I" & n)
+        Next
+        Dim lSeen As New List(Of String)
+        oMenu.Show()
+        Answering(Sub(f) f.Close(), Sub()                                          'an error message closed
+                                        GetType(AVM03.fmAVM03).GetMethod("DispMENUTYPE", lFlags).Invoke(oMenu, {""})   'as at the start
+                                        lSeen.Add(lTypes(lTypes.Count - 1).Text & "," & lItems(0).Tag)
+                                        Tap(lTypes(lTypes.Count - 1))
+                                        lSeen.Add(lTypes(0).Text)
+                                        Tap(lTypes(lTypes.Count - 1))
+                                        lSeen.Add(lTypes(0).Text)
+                                        Tap(oMenu.cmdNextPage)
+                                        lSeen.Add(lItems(0).Tag)
+                                    End Sub)
+        Assert.Equal({"下一頁,Beef",                                               'one type more than buttons; the first type's items
+                      "T" & lTypes.Count,                                         'the types that did not fit
+                      "N",                                                        'back to the first page
+                      "I" & lItems.Count + 1}, lSeen)                             'the items' next page
+    End Sub
+
+    <Fact>
+    Public Sub PreOrder_PickedUpByItsNumberFillsTheOrder()
+        FitsDB.goFC.Query("INSERT INTO PO_H (OrderNo, ShipDate, Amt, PayType, UBNo) VALUES ('W-0007', ?, 230, '', '')", Format(Now, "yyyy/MM/dd"))
+        FitsDB.goFC.Query("INSERT INTO PO_I (OrderNo, ListNo, TypeNo, ItemName, PriceType, PriceCap, ItemType, KPType, ItemCode, Qty, Price, Amt, Remark) VALUES " &
+                          "('W-0007', 1, 1, 'Beef', '1', '', '', '', 'A1', 2, 100, 200, ''), ('W-0007', 2, 1, 'Tea', '1', '', '', '', 'A2', 1, 30, 30, 'Iced')")
+        Dim oList = AVM03.My.MyProject.Forms.fmList
+        oList.fgTmp.Rows = 1
+        Answering(Sub(f)
+                      If TypeOf f Is AVM03.frmNumKey Then CType(f, AVM03.frmNumKey).txtKey.Text = "7" : Tap(CType(f, AVM03.frmNumKey).cmdOK) : Exit Sub
+                      Tap(CType(f, AVM03.frmSure).cmdYes)                             'the order found: confirmed
+                  End Sub, Sub() oList.AddOrderMPO())
+        Assert.Equal(3, oList.fgTmp.Rows)
+        Assert.Equal("Iced", oList.fgTmp(2, AVM03.fmList.FGTMP_ItemNote) & "")
+        Assert.Equal(230, oList.getTotal())
     End Sub
 End Class
