@@ -92,7 +92,7 @@ ErrorHandler:
     ''' True when psInvNo was already issued (an INVOICE row holds it); pvInvDate gets its date.
     ''' </summary>
     Public Function CheckNextNoDup(ByVal psInvNo As String, ByRef pvInvDate As Object) As Boolean
-        Dim rs As FitsRS = frmTM88.OpenRS("SELECT InvDate FROM INVOICE WHERE InvNo = ?", psInvNo)
+        Dim rs As FitsRS = goFC.Query("SELECT InvDate FROM INVOICE WHERE InvNo = ?", psInvNo)
         If rs.EOF Then Return False
         pvInvDate = rs("InvDate")
         Return True

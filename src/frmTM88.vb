@@ -84,7 +84,7 @@ Public Class frmTM88
         Dim lvErr As String = ""
         If psPort = "" Then Exit Sub
 
-        Dim rs As FitsRS = OpenRS("SELECT * FROM OCHECK WHERE CheckNo = ?", psCheckNo)
+        Dim rs As FitsRS = goFC.Query("SELECT * FROM OCHECK WHERE CheckNo = ?", psCheckNo)
         If rs.EOF Then
             lvErr = "查無帳單:" & psCheckNo
             GoTo ExitProc
@@ -97,7 +97,7 @@ Public Class frmTM88
         sb.Append("日期: ").Append(oCheck.GetCheckDate()).Append(" ").Append(oCheck.BillTime).Append(vbLf)
         sb.Append(New String("-"c, piWidth)).Append(vbLf)
 
-        rs = OpenRS("SELECT * FROM ORDERI WHERE RefCheckNo = ? ORDER BY OrderPID, OrderTime, ListNo", psCheckNo)
+        rs = goFC.Query("SELECT * FROM ORDERI WHERE RefCheckNo = ? ORDER BY OrderPID, OrderTime, ListNo", psCheckNo)
         Do Until rs.EOF
             Dim oItem As New ORDERI(rs)
             Dim lvName As String = oItem.ItemName
@@ -135,9 +135,9 @@ ErrorHandler:
         Dim rs As FitsRS
         Dim lvSQL As String = "SELECT * FROM ORDERI WHERE OrderPID = ? AND OrderDate = ?"
         If psOrderTime = "" Then
-            rs = OpenRS(lvSQL & " ORDER BY OrderTime, ListNo", psOrderPID, psOPDate)
+            rs = goFC.Query(lvSQL & " ORDER BY OrderTime, ListNo", psOrderPID, psOPDate)
         Else
-            rs = OpenRS(lvSQL & " AND OrderTime = ? ORDER BY ListNo", psOrderPID, psOPDate, psOrderTime)
+            rs = goFC.Query(lvSQL & " AND OrderTime = ? ORDER BY ListNo", psOrderPID, psOPDate, psOrderTime)
         End If
         If rs.EOF Then Exit Sub
 
@@ -200,12 +200,5 @@ ErrorHandler:
         PortClose(lvPort)
         If Not lvOK Then psErr = "印表機寫入錯誤:" & psPort
         Return lvOK
-    End Function
-
-    ''' <summary>
-    ''' Runs a query whose values are passed as parameters (in the order of the ? marks).
-    ''' </summary>
-    Friend Shared Function OpenRS(ByVal psSQL As String, ByVal ParamArray pArgs() As Object) As FitsRS
-        Return goFC.Query(psSQL, pArgs)
     End Function
 End Class

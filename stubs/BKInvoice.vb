@@ -27,7 +27,7 @@ Public Class BKInvoice
                 ErrorMsg = "資料庫無法連線"
                 Return False
             End If
-            Dim rsChk As FitsAPI.FitsRS = OpenRS(fc, "SELECT * FROM OCHECK WHERE CheckNo = ?", CheckNo)
+            Dim rsChk As FitsAPI.FitsRS = fc.Query("SELECT * FROM OCHECK WHERE CheckNo = ?", CheckNo)
             If rsChk.EOF Then
                 ErrorMsg = "查無帳單:" & CheckNo
                 Return False
@@ -83,7 +83,7 @@ Public Class BKInvoice
             sb.Append("單號:").Append(CheckNo).Append(vbLf)
             If BNo <> "" Then sb.Append("買方:").Append(BNo).Append(vbLf)
             If VIPNo <> "" Then sb.Append("會員:").Append(VIPNo).Append(vbLf)
-            Dim rsItem As FitsAPI.FitsRS = OpenRS(fc, "SELECT * FROM ORDERI WHERE RefCheckNo = ? ORDER BY OrderPID, OrderTime, ListNo", CheckNo)
+            Dim rsItem As FitsAPI.FitsRS = fc.Query("SELECT * FROM ORDERI WHERE RefCheckNo = ? ORDER BY OrderPID, OrderTime, ListNo", CheckNo)
             Do Until rsItem.EOF
                 sb.Append(rsItem("ItemName")).Append(" x").Append(Val(rsItem("Qty"))).Append("  ").Append(Val(rsItem("Amt"))).Append(vbLf)
                 rsItem.MoveNext()
@@ -108,10 +108,6 @@ Public Class BKInvoice
         Finally
             If fc IsNot Nothing AndAlso fc.IsOpen() Then CType(fc, ADODB.Connection).Close()
         End Try
-    End Function
-
-    Private Shared Function OpenRS(ByVal fc As FitsAPI.FitsConnection, ByVal psSQL As String, ByVal ParamArray pArgs() As Object) As FitsAPI.FitsRS
-        Return fc.Query(psSQL, pArgs)
     End Function
 End Class
 
