@@ -189,7 +189,7 @@ Public Class S1Set
                     Dim li As Integer = sl.LimitsCount
                     Debug.Print(sl.OrderItems(0).ItemName)
                     If li = 0 Then
-                        sl.OrderItems(0).Qty = sl.OrderItems(0).Qty * Qty
+                        sl.OrderItems(0).Qty = Qty
                     Else
                         sl.OrderItems(0).Qty = li * Qty
                     End If
@@ -199,8 +199,8 @@ Public Class S1Set
                 If sl.OrderItems(j).Qty = 0 Then Continue For
 
                 ' The amounts of A1 items are folded into the set row, and their own price is
-                ' zeroed. For example, a set price of 100 with an A1 amount of 20 becomes 120 per
-                ' set.
+                ' zeroed. For example, 2 sets at 150 with an A1 amount of 20 become 160 per
+                ' set, 320 in all.
                 If sl.OrderItems(j).ItemType = "A1" Then
                     dTotalAmt += sl.OrderItems(j).Amt
                     sl.OrderItems(j).Price = 0
@@ -209,7 +209,7 @@ Public Class S1Set
             Next
         Next
         If Not dTotalAmt = 0 Then
-            dC = ValFS(CStr(pGrid(pS1Row, COL_ITEMNAME))) + dTotalAmt
+            dC = ValFS(CStr(pGrid(pS1Row, COL_ITEMNAME))) + dTotalAmt / Qty
             pGrid(pS1Row, COL_ITEMNAME) = dC
             pGrid(pS1Row, COL_B) = dC * ValFS(CStr(pGrid(pS1Row, 3)))
         End If

@@ -478,7 +478,7 @@ ErrHand:
             ' Picture mode shows the image and the name strip and hides the plain button. Text
             ' mode does the reverse.
             If lsImgFile <> "" AndAlso FileExists(lsImgFile) Then
-                mItemImageList(liIndex).Load(lsImgFile)
+                mItemImageList(liIndex).Load(FSPath(lsImgFile))
                 mItemButtonList.Item(liIndex).Visible = False
                 mItemImageList.Item(liIndex).Visible = True
                 mItemNameList.Item(liIndex).Visible = True
@@ -640,7 +640,7 @@ ErrHand:
                 mItemImageList(liIndex).Visible = False
                 mItemNameList(liIndex).Visible = False
             Else
-                mItemImageList(liIndex).Load(lsImgFile)
+                mItemImageList(liIndex).Load(FSPath(lsImgFile))
                 mItemButtonList.Item(liIndex).Visible = False
                 mItemImageList(liIndex).Visible = True
                 mItemNameList(liIndex).Visible = True
@@ -801,17 +801,17 @@ ErrHand:
 
     Private Sub cmdItemNote_Click(sender As Object, e As EventArgs) Handles cmdItemNote.Click
         On Error GoTo ErrHand
-        Dim liRow As Integer, lsMsg As String = "", lsAddPrice As String = ""
+        Dim liRow As Integer, lsMsg As String = ""
         gsTime = Now()
         liRow = fmList.getFGTmpRow()
         ' Row 0 is the header, so a note needs a selected order row of 1 or more.
         If liRow < 1 Then
             Exit Sub
         Else
-            If fmItemNote.ShowForm(miTypeNo, lsMsg, lsAddPrice, "") = False Then
+            If fmItemNote.ShowForm(miTypeNo, lsMsg, "", "") = False Then
                 GoTo ExitPoint
             Else
-                fmList.SetItemNote(lsMsg, lsAddPrice)
+                fmList.SetItemNote(lsMsg)
             End If
         End If
 ExitPoint:

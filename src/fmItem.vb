@@ -63,7 +63,7 @@ Err_Handler:
             ' initForm.
             sPicFile = AddBackslash(msImagePath, "\") & psItemCode & ".jpg"
             If FileExists(sPicFile) Then
-                picItemImg.Load(sPicFile)
+                picItemImg.Load(FSPath(sPicFile))
                 picItemImg.Visible = True
             End If
         End If

@@ -733,7 +733,7 @@ ErrorHandler:
 
     Sub ShowMsg(ByVal psMsg As String)
         On Error GoTo ErrorHandler
-
+        DisplblMsg(lblMsg, psMsg, 0)
 ExitErrorHandler:
         On Error Resume Next
         Exit Sub
@@ -1391,7 +1391,7 @@ ErrorHandler:
     End Function
 
     'used in AddItem
-    Sub SetItemNote(ByVal psItemNote As String, Optional ByVal psAddPrice As String = "")
+    Sub SetItemNote(ByVal psItemNote As String)
         On Error GoTo ErrorHandler
 
         Dim lvCurRow As Integer
@@ -1412,12 +1412,6 @@ ErrorHandler:
                 Else
                     .Item(lvCurRow, FGTMP_ItemNote) = (lvNote) & "." & (psItemNote)
                 End If
-            End If
-            ' The notes' extra charge (fmItemNote) goes onto the row's price and amount.
-            If ValFS(psAddPrice) <> 0 Then
-                .Item(lvCurRow, FGTMP_Price) = ValFS(.Item(lvCurRow, FGTMP_Price)) + ValFS(psAddPrice)
-                .Item(lvCurRow, FGTMP_Amt) = .Item(lvCurRow, FGTMP_Price) * ValFS(.Item(lvCurRow, FGTMP_Qty))
-                Call CalcTotal()
             End If
         End With
 

@@ -440,6 +440,7 @@ ErrorHandler:
                 vMsg = vMsg & vbCrLf & "已印出退款憑單, 請速持單至櫃台處理"
                 frmMsg.ShowMsg(vMsg, "", False)
                 Call fmList.ClearWorkData(fmAVM03.fgTmp)
+                Me.Hide()
                 GoTo ExitHandler
             End If
             iCHANGE = iActPay - iAmt

@@ -11,6 +11,10 @@ Public Class fmWelcome
         On Error GoTo Err_Exit
         bmBase.DoEvents()
         cmdMPO_Pick1.Visible = False
+        If gsAVM_MPO = "Y" Then
+            cmdMPO_Pick2.Visible = True
+            cmdMPO_Pick2.BringToFront()
+        End If
         Me.Show()
 Exit_Function:
         On Error Resume Next

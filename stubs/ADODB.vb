@@ -45,8 +45,8 @@ Namespace ADODB
                 End Select
                 lsOut &= lsPart & ";"
             Next
-            If lbOleDb Then Return "DRIVER=SQLite3 ODBC Driver;Database=../DB/" & lsCatalog & ".db;"
-            Return lsOut
+            If lbOleDb Then Return "DRIVER=SQLite3 ODBC Driver;Database=../DB/" & lsCatalog & ".db;NoCreat=1;"
+            Return lsOut & "NoCreat=1;"
         End Function
 
         Public Function Execute(ByVal CommandText As String) As Recordset

@@ -1,6 +1,6 @@
 ' Jobs through the program's own code: the start (as a process), browsing the menu's pages,
-' clearing the order, item notes with their charge, the staff exit behind the login, the
-' pre-order pickup.
+' clearing the order, the required flavour, the staff exit behind the login, the pre-order
+' pickup.
 Public Class JobTests
 
     Public Sub New()
@@ -10,11 +10,6 @@ Public Class JobTests
         FitsDB.goFC.Query("INSERT INTO MENUITEM (TypeNo, ItemNo, ItemName, ItemType, Price1, Price2, Price3, KPType, ItemCode, AvailQty, AvailTime, CtrlFlag, Remark, OpenCode) " &
                           "VALUES (1, 1, 'Beef', '', 100, 0.01, 0.01, '', 'A1', 0, '', '', '', '')")
         FitsDB.goFC.Query("INSERT INTO MENUNOTE (TypeNo, ListNo, ItemNote, Remark) VALUES (1, 1, 'Egg', '10'), (1, 2, 'Spicy', '')")
-    End Sub
-
-    ' A click as the user makes it, also on controls the designer keeps hidden.
-    Private Shared Sub Tap(ByVal pCtl As Windows.Forms.Control)
-        GetType(Windows.Forms.Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(pCtl, {EventArgs.Empty})
     End Sub
 
     Private Shared Sub OrderBeef()
@@ -96,21 +91,19 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub ItemNote_NoteAndItsChargeLandOnTheOrderRow()
-        Dim oMenu = AVM03.My.MyProject.Forms.fmAVM03, oList = AVM03.My.MyProject.Forms.fmList
+    Public Sub ItemNote_RequiredFlavourLandsOnTheRowWithoutCharge()
+        Dim oList = AVM03.My.MyProject.Forms.fmList
         oList.fgTmp.Rows = 1
-        OrderBeef()
-        GetType(AVM03.fmAVM03).GetField("miTypeNo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(oMenu, 1)   'type 1 tapped
+        FitsDB.goFC.Query("UPDATE MENUITEM SET CtrlFlag = 'AN'")
         Answering(Sub(f)
-                      For Each c As Windows.Forms.Control In CType(f, AVM03.fmItemNote).plItem.Controls
-                          If c.Text = "Egg" OrElse c.Text = "Spicy" Then CType(c, Windows.Forms.CheckBox).Checked = True
+                      If TypeOf f Is AVM03.fmItem Then Tap(CType(f, AVM03.fmItem).cmdOK) : Exit Sub
+                      For Each c As Windows.Forms.Control In CType(f, AVM03.fmPickBtn).pnlBtn.Controls
+                          If c.Text = "Egg" Then Tap(c)                                   'the note whose Remark is 10
                       Next
-                      Tap(CType(f, AVM03.fmItemNote).cmdOK)
-                  End Sub, Sub() Tap(oMenu.cmdItemNote))
-        Assert.Equal("Egg.Spicy", oList.fgTmp(1, AVM03.fmList.FGTMP_ItemNote) & "")
-        Assert.Equal("110", oList.fgTmp(1, AVM03.fmList.FGTMP_Price) & "")
-        Assert.Equal("110", oList.fgTmp(1, AVM03.fmList.FGTMP_Amt) & "")
-        Assert.Equal(110, oList.getTotal())
+                  End Sub, Sub() oList.AddOrderTmp(1, "Beef", AVM03.My.MyProject.Forms.fmAVM03.fgTmp))
+        Assert.Equal("Egg", oList.fgTmp(1, AVM03.fmList.FGTMP_ItemNote) & "")
+        Assert.Equal("100", oList.fgTmp(1, AVM03.fmList.FGTMP_Price) & "")
+        Assert.Equal(100, oList.getTotal())
     End Sub
 
     <Fact>
@@ -169,12 +162,19 @@ Public Class JobTests
         FitsDB.goFC.Query("INSERT INTO PO_H (OrderNo, ShipDate, Amt, PayType, UBNo) VALUES ('W-0007', ?, 230, '', '')", Format(Now, "yyyy/MM/dd"))
         FitsDB.goFC.Query("INSERT INTO PO_I (OrderNo, ListNo, TypeNo, ItemName, PriceType, PriceCap, ItemType, KPType, ItemCode, Qty, Price, Amt, Remark) VALUES " &
                           "('W-0007', 1, 1, 'Beef', '1', '', '', '', 'A1', 2, 100, 200, ''), ('W-0007', 2, 1, 'Tea', '1', '', '', '', 'A2', 1, 30, 30, 'Iced')")
-        Dim oList = AVM03.My.MyProject.Forms.fmList
+        Dim oList = AVM03.My.MyProject.Forms.fmList, oW = AVM03.My.MyProject.Forms.fmWelcome
         oList.fgTmp.Rows = 1
+        AVM03.bmAVM.gsAVM_MPO = "Y"
+        Try
+            oW.ShowForm()
+        Finally
+            AVM03.bmAVM.gsAVM_MPO = ""
+        End Try
+        Assert.True(oW.cmdMPO_Pick2.Visible)
         Answering(Sub(f)
                       If TypeOf f Is AVM03.frmNumKey Then CType(f, AVM03.frmNumKey).txtKey.Text = "7" : Tap(CType(f, AVM03.frmNumKey).cmdOK) : Exit Sub
                       Tap(CType(f, AVM03.frmSure).cmdYes)                             'the order found: confirmed
-                  End Sub, Sub() oList.AddOrderMPO())
+                  End Sub, Sub() Tap(oW.cmdMPO_Pick2))
         Assert.Equal(3, oList.fgTmp.Rows)
         Assert.Equal("Iced", oList.fgTmp(2, AVM03.fmList.FGTMP_ItemNote) & "")
         Assert.Equal(230, oList.getTotal())

@@ -7,8 +7,8 @@ Public Class OrderTests
         For Each s In {"INSERT INTO MENUTYPE (TypeNo, TypeName, Price1Cap, Price2Cap, Discount) VALUES (1, 'N', 'L', 'S', 90), (2, 'SET', '', '', 0)",
                        "INSERT INTO MENUITEM (TypeNo, ItemNo, ItemName, ItemType, Price1, Price2, Price3, KPType, ItemCode, AvailQty, AvailTime, CtrlFlag, Remark, OpenCode) VALUES " &
                        "(1, 1, 'Beef', '', 125, 100, 0.01, '', 'A1', 0, '', '', '', ''), (1, 2, 'Plain', '', 0.01, 50, 0.01, '', 'A2', 0, '', '', '', ''), " &
-                       "(2, 1, 'SetA', 'S1', 200, 0.01, 0.01, '', 'S1', 0, '', '1', '', ''), " &
-                       "(1101, 1, 'Tea', '', 0, 0, 0, '', 'Y', 0, '', 'LV1', 'SetA', ''), (1101, 2, 'Cola', '', 0, 0, 0, '', 'G', 0, '', 'LV1', 'SetA', ''), " &
+                       "(2, 1, 'SetA', 'S1', 150, 0.01, 0.01, '', 'S1', 0, '', '1', '', ''), " &
+                       "(1101, 1, 'Tea', '', 0, 0, 0, '', 'Y', 0, '', 'LV1', 'SetA', ''), (1101, 2, 'Cola', 'A1', 20, 0, 0, '', 'G', 0, '', 'LV1', 'SetA', ''), " &
                        "(1101, 1, 'Fries', '', 0, 0, 0, '', 'Y', 0, '', 'LV2', 'SetA', '')"}
             FitsDB.goFC.Query(s)
         Next
@@ -80,7 +80,23 @@ Public Class OrderTests
     End Sub
 
     <Fact>
-    Public Sub SetMeal_LevelLimitScalesWithSets()
+    Public Sub SetMeal_TwoSetsChargedOnceAndLevelLimitScales()
+        Dim oList = AVM03.My.MyProject.Forms.fmList
+        oList.fgTmp.Rows = 1
+        Answering(Sub(f)
+                      If TypeOf f Is AVM03.fmItem Then
+                          Tap(CType(f, AVM03.fmItem).cmdN02) : Tap(CType(f, AVM03.fmItem).cmdOK)        '2 sets
+                      ElseIf CType(f, AVM03.fmSetAuto).txtQty02.Text = "" Then
+                          Tap(CType(f, AVM03.fmSetAuto).cmdItem02)                                     'Cola (+20) once
+                      Else
+                          Tap(CType(f, AVM03.fmSetAuto).cmdOK)
+                      End If
+                  End Sub, Sub() oList.AddOrderTmp(2, "SetA", AVM03.My.MyProject.Forms.fmAVM03.fgTmp))
+        Assert.Equal(4, oList.fgTmp.Rows)
+        Assert.Equal("2", oList.fgTmp(1, AVM03.fmList.FGTMP_Qty) & "")
+        Assert.Equal(320, oList.getTotal())                                     '150 x 2 + 20
+        Assert.Equal({"Cola,1", "Fries,2"}, {oList.fgTmp(2, AVM03.fmList.FGTMP_ItemName) & "," & oList.fgTmp(2, AVM03.fmList.FGTMP_Qty), oList.fgTmp(3, AVM03.fmList.FGTMP_ItemName) & "," & oList.fgTmp(3, AVM03.fmList.FGTMP_Qty)})
+
         Dim oSet As New AVM03.S1Set("2", "SetA")
         Assert.Equal(1, oSet.DisplayItems)                                       'one choice level shown
         oSet.NextLevel()

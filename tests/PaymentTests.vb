@@ -72,8 +72,8 @@ Public Class PaymentTests
 
     ''' <summary>
     ''' Plays the customer while pAct runs: on the payment screen presses psPay ("cash" or "line")
-    ''' once and then the exit, types psCode on the keypad, answers every message with OK; returns
-    ''' the messages.
+    ''' once and then the exit (noting the screen left up), types psCode on the keypad, answers
+    ''' every message with OK; returns the messages.
     ''' </summary>
     Private Shared Function Customer(ByVal psPay As String, ByVal psCode As String, ByVal pAct As Action) As List(Of String)
         Dim lMsgs As New List(Of String)
@@ -88,6 +88,8 @@ Public Class PaymentTests
                                Dim b As Windows.Forms.Button = Nothing
                                If TypeOf f Is AVM03.fmPayMent Then
                                    Dim p = CType(f, AVM03.fmPayMent)
+                                   If lbPaid AndAlso lMsgs.Count = 0 Then Exit Sub     'the printer check before the first message
+                                   If lbPaid Then lMsgs.Add("(payment screen still up)")
                                    b = If(lbPaid, p.cmdExit, If(psPay = "cash", p.cmdCashPay, p.cmdLinePay))
                                    lbPaid = True
                                ElseIf TypeOf f Is AVM03.frmANumKey Then
@@ -155,6 +157,8 @@ Public Class PaymentTests
             mSim.StandardInput.WriteLine("bill 100")
             Dim lMsgs = PayOrder("cash")
             Assert.Contains(lMsgs, Function(s) s.Contains("已收金額:100"))
+            Assert.DoesNotContain("(payment screen still up)", lMsgs)
+            Assert.True(AVM03.My.MyProject.Forms.fmWelcome.Visible)             'the next customer
         Finally
             AVM03.bmAVM03.giPayTimeOut = 90
         End Try

@@ -28,6 +28,11 @@ Public Module TestDb
         Return "DRIVER=SQLite3 ODBC Driver;Database=" & psDbPath & ";"
     End Function
 
+    ' A click as the user makes it, also on controls the designer keeps hidden.
+    Public Sub Tap(ByVal pCtl As Windows.Forms.Control)
+        GetType(Windows.Forms.Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(pCtl, {EventArgs.Empty})
+    End Sub
+
     ' Runs pAct while a timer hands each modal dialog it opens to pAnswer.
     Public Sub Answering(ByVal pAnswer As Action(Of Windows.Forms.Form), ByVal pAct As Action)
         Dim t As New Windows.Forms.Timer With {.Interval = 200}
