@@ -51,17 +51,17 @@ Public Class InvPrinter
     Public Property PageCount As Integer
 
     ''' <summary>
-    ''' The invoice proof on the T70E2. pbReprint marks a second print of the same number.
+    ''' The invoice proof on the T70E2.
     ''' </summary>
     Public Function PrintInv_T70E2(ByVal plsItems As List(Of String), ByVal pbReprint As Boolean) As Boolean
-        Return PrintProof(plsItems, pbReprint)
+        Return PrintProof(plsItems)
     End Function
 
     ''' <summary>
     ''' The invoice proof on the WP-K650 (the same 57mm layout).
     ''' </summary>
     Public Function PrintInv_WPK650(ByVal plsItems As List(Of String), ByVal pbReprint As Boolean) As Boolean
-        Return PrintProof(plsItems, pbReprint)
+        Return PrintProof(plsItems)
     End Function
 
     ''' <summary>
@@ -94,7 +94,7 @@ Public Class InvPrinter
         Return Send(sb)
     End Function
 
-    Private Function PrintProof(ByVal plsItems As List(Of String), ByVal pbReprint As Boolean) As Boolean
+    Private Function PrintProof(ByVal plsItems As List(Of String)) As Boolean
         On Error GoTo ErrorHandler
         Dim sb As New System.Text.StringBuilder
         Dim lvDate As Date = CVDate(InvDate)
@@ -117,7 +117,6 @@ Public Class InvPrinter
         sb.Append(vbLf)
         Dim lvCode As String = lvPeriod & InvNO & RandomCode
         sb.Append(ChrW(29)).Append("k").Append(ChrW(69)).Append(ChrW(lvCode.Length)).Append(lvCode).Append(vbLf)
-        If pbReprint Then sb.Append("補印").Append(vbLf)
         ' A buyer's tax ID asks for the items and the tax on the proof.
         If BNo <> "" Then
             AppendItems(sb, plsItems)

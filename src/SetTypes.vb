@@ -38,12 +38,6 @@ Public Class TBLINFO
     Public Sub New()
         MyBase.New("TBLINFO")
     End Sub
-    Public Sub New(pCnt As FitsConnection)
-        MyBase.New("TBLINFO", pCnt)
-    End Sub
-    Public Sub New(ByVal pRS As FitsRS)
-        MyBase.New("TBLINFO", pRS)
-    End Sub
 
     Public Property AreaNo() As Integer
         Set(ByVal value As Integer)

@@ -190,12 +190,11 @@ ErrorHandler:
     End Function
 
     ''' <summary>
-    ''' Writes invLast.txt: the next number, the last issued number and, when given, psMemo.
+    ''' Writes invLast.txt: the next number and the last issued number.
     ''' </summary>
     Public Function WriteInvLast(ByVal psNext As String, ByVal psLast As String, ByVal psFile As String, ByVal psMemo As String) As Boolean
         On Error GoTo ErrorHandler
         Dim lvText As String = psNext & vbCrLf & psLast & vbCrLf
-        If psMemo <> "" Then lvText = lvText & psMemo & vbCrLf
         IO.File.WriteAllText(FSPath(psFile), lvText)
         Return True
 ErrorHandler:

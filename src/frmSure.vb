@@ -6,15 +6,12 @@ Public Class frmSure
     Friend WithEvents cmdNo As Button
 
     ''' <summary>
-    ''' Returns True on Yes. pvDefault "N" (or False) makes No the default button; psYes/psNo,
-    ''' when given, replace the button captions.
+    ''' Returns True on Yes. pvDefault "N" (or False) makes No the default button.
     ''' </summary>
     Public Function ShowMsg(ByVal psMsg As String, Optional ByVal psTitle As String = "", Optional ByVal pvDefault As Object = "Y", Optional ByVal psYes As String = "", Optional ByVal psNo As String = "") As Boolean
         On Error GoTo ErrorHand
         lblMsg.Text = psMsg
         Me.Text = psTitle
-        cmdYes.Text = IIf(psYes = "", "是", psYes)
-        cmdNo.Text = IIf(psNo = "", "否", psNo)
         If UCase(CStr(pvDefault)) = "N" Or UCase(CStr(pvDefault)) = "FALSE" Then
             Me.AcceptButton = cmdNo
         Else
@@ -45,11 +42,13 @@ ErrorHand:
         cmdYes.DialogResult = Windows.Forms.DialogResult.Yes
         cmdYes.Font = New Font("新細明體", 20.25!, FontStyle.Bold, GraphicsUnit.Point, CType(136, Byte))
         cmdYes.Location = New Point(120, 305)
+        cmdYes.Text = "是"
         cmdYes.Size = New Size(160, 75)
         cmdYes.UseVisualStyleBackColor = True
         cmdNo.DialogResult = Windows.Forms.DialogResult.No
         cmdNo.Font = cmdYes.Font
         cmdNo.Location = New Point(360, 305)
+        cmdNo.Text = "否"
         cmdNo.Size = New Size(160, 75)
         cmdNo.UseVisualStyleBackColor = True
         Me.BackColor = Color.FromArgb(255, 255, 192)

@@ -33,12 +33,11 @@ Public Class frmTM88
     End Sub
 
     ''' <summary>
-    ''' The receipt on a 58mm bill printer. psHead and psTail, when given, are printed above and
-    ''' below it.
+    ''' The receipt on a 58mm bill printer. psTail, when given, is printed below it.
     ''' </summary>
     Public Sub PrintCheck58mm(ByVal psPrinter As String, ByVal psCheckNo As String, ByVal psHead As String, ByVal psTail As String)
         Dim lvErr As String = ""
-        PrintReceipt(psCheckNo, psTail, psPrinter, WIDTH_58, lvErr, psHead)
+        PrintReceipt(psCheckNo, psTail, psPrinter, WIDTH_58, lvErr)
         If lvErr <> "" Then WriteLog("PrintCheck58mm:" & lvErr)
     End Sub
 
@@ -79,7 +78,7 @@ Public Class frmTM88
         PrintTicket("包裝單", psOrderPID, psOrderTime, gOPDate, psPrinter, False)
     End Sub
 
-    Private Sub PrintReceipt(ByVal psCheckNo As String, ByVal psChangeMsg As String, ByVal psPort As String, ByVal piWidth As Integer, ByRef psErrMsg As String, Optional ByVal psHead As String = "")
+    Private Sub PrintReceipt(ByVal psCheckNo As String, ByVal psChangeMsg As String, ByVal psPort As String, ByVal piWidth As Integer, ByRef psErrMsg As String)
         On Error GoTo ErrorHandler
         Dim lvErr As String = ""
         If psPort = "" Then Exit Sub
@@ -91,7 +90,6 @@ Public Class frmTM88
         End If
         Dim oCheck As New OCHECK(rs)
         Dim sb As New System.Text.StringBuilder
-        If psHead <> "" Then sb.Append(psHead).Append(vbLf)
         sb.Append(ESC_BIG).Append("交易明細").Append(vbLf).Append(ESC_NORMAL)
         sb.Append("單號: ").Append(oCheck.CheckNo).Append(vbLf)
         sb.Append("日期: ").Append(oCheck.GetCheckDate()).Append(" ").Append(oCheck.BillTime).Append(vbLf)

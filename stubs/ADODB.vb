@@ -146,29 +146,21 @@ Namespace ADODB
             mRs = pRs
         End Sub
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return mRs.Names.Count
-            End Get
-        End Property
-
         Default Public ReadOnly Property Item(ByVal Index As Object) As Field
             Get
                 Dim k As Integer = mRs.Ordinal(Index)
                 If k < 0 OrElse k >= mRs.Names.Count Then
                     Throw New IndexOutOfRangeException("Item cannot be found in the collection: " & CStr(Index))
                 End If
-                Return New Field(mRs.Names(k), mRs.Rows(mRs.Pos)(k))
+                Return New Field(mRs.Rows(mRs.Pos)(k))
             End Get
         End Property
     End Class
 
     Public Class Field
-        Public ReadOnly Property Name As String
         Public ReadOnly Property Value As Object
 
-        Friend Sub New(ByVal psName As String, ByVal pValue As Object)
-            Name = psName
+        Friend Sub New(ByVal pValue As Object)
             Value = pValue
         End Sub
     End Class

@@ -82,7 +82,6 @@ Public Class BKInvoice
             sb.Append(lvDate).Append(" 隨機碼:").Append(lvRandom).Append(vbLf)
             sb.Append("單號:").Append(CheckNo).Append(vbLf)
             If BNo <> "" Then sb.Append("買方:").Append(BNo).Append(vbLf)
-            If VIPNo <> "" Then sb.Append("會員:").Append(VIPNo).Append(vbLf)
             Dim rsItem As FitsAPI.FitsRS = fc.Query("SELECT * FROM ORDERI WHERE RefCheckNo = ? ORDER BY OrderPID, OrderTime, ListNo", CheckNo)
             Do Until rsItem.EOF
                 sb.Append(rsItem("ItemName")).Append(" x").Append(Val(rsItem("Qty"))).Append("  ").Append(Val(rsItem("Amt"))).Append(vbLf)

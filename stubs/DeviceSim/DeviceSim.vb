@@ -173,17 +173,12 @@ Module DeviceSim
         End While
     End Sub
 
-    ' CRC-16 of the coin frames: polynomial 8005, start FFFF, not reflected.
+    ' CRC-16 of the coin frames (HurcoCRC of stubs/) over piCount bytes from piStart.
     Private Function Crc16(ByVal pData() As Byte, ByVal piStart As Integer, ByVal piCount As Integer) As Integer
-        Dim lCrc As Integer = &HFFFF
-        For i As Integer = piStart To piStart + piCount - 1
-            lCrc = lCrc Xor (CInt(pData(i)) << 8)
-            For k As Integer = 1 To 8
-                If (lCrc And &H8000) <> 0 Then lCrc = (lCrc << 1) Xor &H8005 Else lCrc = lCrc << 1
-                lCrc = lCrc And &HFFFF
-            Next
-        Next
-        Return lCrc
+        Dim lPart(piCount - 1) As Byte
+        Array.Copy(pData, piStart, lPart, 0, piCount)
+        Dim lCrc() As Byte = New HurcoCRC.CRC16CCITT(HurcoCRC.CRC16CCITT.InitialCRCValue.NonZero1).ComputeCheckSumBytes(lPart)
+        Return lCrc(0) Or (CInt(lCrc(1)) << 8)
     End Function
 
     ' 5A 80 LEN DATA CRC-low CRC-high, the CRC over 80 LEN DATA.
