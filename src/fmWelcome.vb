@@ -11,11 +11,11 @@ Public Class fmWelcome
         On Error GoTo Err_Exit
         bmBase.DoEvents()
         cmdMPO_Pick1.Visible = False
+        Me.Show()
         If gsAVM_MPO = "Y" Then
             cmdMPO_Pick2.Visible = True
             cmdMPO_Pick2.BringToFront()
         End If
-        Me.Show()
 Exit_Function:
         On Error Resume Next
         Exit Sub
