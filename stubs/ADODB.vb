@@ -45,7 +45,7 @@ Namespace ADODB
                 End Select
                 lsOut &= lsPart & ";"
             Next
-            If lbOleDb Then Return "DRIVER=SQLite3 ODBC Driver;Database=../DB/" & lsCatalog & ".db;NoCreat=1;"
+            If lbOleDb Then lsOut = "DRIVER=SQLite3 ODBC Driver;Database=../DB/" & lsCatalog & ".db;"
             Return lsOut & "NoCreat=1;"
         End Function
 
