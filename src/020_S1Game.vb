@@ -148,11 +148,11 @@ Public Class S1Set
                     End If
                 End If
                 For j As Integer = 0 To sl.OrderItems.Count - 1
-                    ' Items already at zero stay at zero, so only selected automatic items are
-                    ' rescaled from InitQty.
+                    ' Items already at zero stay at zero, so only selected automatic items of a
+                    ' level with choices are rescaled from InitQty.
                     If sl.OrderItems(j).Qty = 0 Then Continue For
                     Dim item As OrderItem = CType(sl.OrderItems(j), OrderItem)
-                    If item.AutoQty Then
+                    If item.AutoQty And sl.OrderItems.Count > 1 Then
                         item.Qty = item.InitQty * Qty
                     End If
                 Next
@@ -200,8 +200,8 @@ Public Class S1Set
 
                 ' The amounts of A1 items are folded into the set row, and their own price is
                 ' zeroed. For example, 2 sets at 150 with an A1 amount of 20 become 160 per
-                ' set, 320 in all.
-                If sl.OrderItems(j).ItemType = "A1" Then
+                ' set, 320 in all. Without a set row (OrderS2) they keep their own price.
+                If sl.OrderItems(j).ItemType = "A1" And Not _orderS2 Then
                     dTotalAmt += sl.OrderItems(j).Amt
                     sl.OrderItems(j).Price = 0
                 End If
@@ -265,9 +265,8 @@ Public Class S1LV
             If iItemBase = -1 Then iItemBase = Int(iItemNo / 6) * 6
             iItemNo -= iItemBase
 
-            sRemark = _S1Item.ItemName
             OI = New OrderItem(iItemNo, sItemName, sItemType, sKPType, _
-                              liItemCode, sPrice1, sPrice2, sRemark, _
+                              liItemCode, sPrice1, sPrice2, _S1Item.ItemName, _
                                sCtrlFlag, Me)
             iQty = 0
             Select Case sRemark

@@ -15,6 +15,7 @@ Public Class InvPrinter
     Public Property Head3 As String = ""
     Public Property InvType As String = ""
     Public Property piInvHeadSKip As Integer
+    Public Property piInvTailJump As Integer
     Public Property InvNO As String = ""
     Public Property InvDate As String = ""
     Public Property StoreID As String = ""
@@ -125,6 +126,7 @@ Public Class InvPrinter
         End If
         If BottomLine1 <> "" Then sb.Append(BottomLine1).Append(vbLf)
         If BottomLine2 <> "" Then sb.Append(BottomLine2).Append(vbLf)
+        If piInvTailJump > 0 Then sb.Append(ChrW(27)).Append("d").Append(ChrW(piInvTailJump))
         Return Send(sb)
 ErrorHandler:
         ErrorSave("PrintProof", "")

@@ -175,7 +175,7 @@ Public Class OrderItem
         pGrid.AddItem(lsLine)
         For lnSeq = 1 To lnOrgQty
             pGrid.AddItem(lsLine)
-            pGrid.Item(pGrid.Rows - 1, 0) = pGrid.Rows - lnFromRow
+            pGrid.Item(pGrid.Rows - 1, 0) = pGrid.Rows - 1 - lnFromRow
         Next
     End Sub
 

@@ -192,7 +192,7 @@ L2:
             lTmpStr = _T("中斷退幣機的連接失敗", "")
             WriteLog(lTmpStr)
             frmMsg.ShowMsg(lTmpStr, "", False)     '秀出訊息
-            GoTo L2
+            Exit Sub
         End If
         lTmpStr = _T("中斷退幣機的連接", "")
         WriteLog(lTmpStr)
@@ -333,7 +333,7 @@ L1:
         lLen = 0
         PortRead(piPtr, lReturnBuf, 14, lLen)      '讀取接收的指令
         WriteLog("Enable_GetBytes:" & CStr(lLen) & "=>" + HexDumpA(lReturnBuf, 10, " "))
-        lOK = True
+        If lReturnBuf(2) = &H1 And lReturnBuf(3) = &HF0 Then lOK = True
 L2:
         On Error Resume Next
 
@@ -683,7 +683,7 @@ L2:
         lByte(2) = 1
         PortPut(lPort, lByte)           '查詢狀態
         PortRead(lPort, lDataBuf, 3, lRcvDataBuf)
-        If GetBit(lDataBuf(0), 3) = 1 Then              'Bit 3
+        If lRcvDataBuf < 1 Or GetBit(lDataBuf(0), 3) = 1 Then              'Bit 3
             lTmpStr = _T("印表機狀態錯誤", "")
             WriteLog(lTmpStr)
             GoTo L2
@@ -777,6 +777,7 @@ L1:
                 ' not process
             End If
             If piPaidAmt >= piPayAmt Then
+                lOK = True
                 Exit Do
             End If
         Loop
@@ -999,10 +1000,11 @@ L1:
         ReDim lReturnBuf(10)
         PortPut(lP, lByte)     '傳出查詢狀態的指令
         lLen = 0
+        Dim lStartTime As Date = Now()
         Do
             PortRead(lP, lReturnBuf, 10, lLen)      '讀取接收的指令
             DoEvents()
-        Loop Until lLen > 0
+        Loop Until lLen > 0 Or Math.Abs(DateDiff(DateInterval.Second, lStartTime, Now())) > giPayTimeOut
         lP1 = System.BitConverter.ToString(lReturnBuf, 4, 1)
         If lP1 <> "72" Then         'READY(r)
             GoTo L2
@@ -1290,7 +1292,7 @@ L1:
         lByte(2) = 1
         PortPut(lPort, lByte)           '查詢狀態
         PortRead(lPort, lDataBuf, 3, lRcvDataBuf)
-        If GetBit(lDataBuf(0), 3) = 1 Then              'Bit 3
+        If lRcvDataBuf < 1 Or GetBit(lDataBuf(0), 3) = 1 Then              'Bit 3
             lTmpStr = _T("印表機狀態錯誤", "") & Hex(lDataBuf(0))
             lTmpByes = lTmpStr
             WriteLog(lTmpByes)
@@ -1414,6 +1416,7 @@ L1:
         If Not PortOpen("COM6", lPort, 115200, 0, 500, 8) Then         '錢幣機PORT6
             lTmpStr = _T("連接退幣機失敗", "") & "COM6"
             WriteLog(lTmpStr)
+            piRefundAmt = l50 * 50 + lAmount
             GoTo L2
         End If
         lrefund = 0

@@ -103,7 +103,7 @@ Module bmINVLib
             llInvTailJump = ValFS(vParaValue)
         End If
 
-        poInvPrn.piInvHeadSKip = llInvTailJump
+        poInvPrn.piInvTailJump = llInvTailJump
 
 ExitProc:
         On Error Resume Next
@@ -244,9 +244,9 @@ ErrHandle:
                     vRST.MoveNext()
                 Loop
 
-                ' With zero or one stored item line, a summary line "desc:1:pretax: :amount" is
-                ' appended, using txtInvTotalDscp or 餐飲費 as the description.
-                If plsItems.Count > 1 Then
+                ' With no stored item line, a summary line "desc:1:pretax: :amount" is appended,
+                ' using txtInvTotalDscp or 餐飲費 as the description.
+                If plsItems.Count > 0 Then
                     getInvData = True
                 Else
                     vTotalDscp = Trim(GetSetting("BK3", "IP", "txtInvTotalDscp"))
@@ -1143,8 +1143,7 @@ ErrHandle:
             vLineText = vLineText & " "
             vLineText = vLineText & ":" & CStr(vItemPrice)
 
-            ' There is no NoDetail marker here, so on reprint getInvData sees one item line and
-            ' appends its own summary line.
+            ' There is no NoDetail marker here: on reprint getInvData reads this one item line.
             InvE.ListNo = 1
             InvE.LineType = ""
             InvE.LineText = vLineText

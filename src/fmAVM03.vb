@@ -101,10 +101,10 @@ ErrHand:
 
         lsSQL = "SELECT Count(TypeName) as CountType FROM MENUTYPE"
         lsSQL += " WHERE TypeNo < 900 "
-        vSQL += " and not ( remark like '%POS%'  ) "
-        vSQL += "  and not ( remark = 'IX' ) "
-        vSQL += " and TypeName <> " & QuotStr(_T("非折扣類", ""), False)
-        vSQL += " and TypeName <> " & QuotStr(_T("券類", ""), False)
+        lsSQL += " and not ( remark like '%POS%'  ) "
+        lsSQL += "  and not ( remark = 'IX' ) "
+        lsSQL += " and TypeName <> " & QuotStr(_T("非折扣類", ""), False)
+        lsSQL += " and TypeName <> " & QuotStr(_T("券類", ""), False)
         lRs = goFC.Execute(lsSQL, 0)
         If lRs.EOF Then
 
@@ -489,8 +489,8 @@ ErrHand:
                 mItemNameList.Item(liIndex).Visible = False
             End If
             liIndex += 1
-            If liIndex >= liMax Then Exit While
             lRs.MoveNext()
+            If liIndex >= liMax Then Exit While
         End While
         While liIndex < liMax
             mItemButtonList.Item(liIndex).Visible = False
@@ -943,11 +943,10 @@ ErrHand:
     ''' Toggles between normal and triple height while keeping the bottom edge fixed. With top 626
     ''' and height 146, the grid becomes top 334 and height 438, and the bottom stays at 772.
     ''' </summary>
+    Private mkTmpHeight As Integer = 0
     Private Sub fgTmp_Click(sender As Object, e As EventArgs) Handles fgTmp.Click
         On Error GoTo ErrHand
-        ' The base height is captured on the first click, separately in this handler and in
-        ' cmdUpDown_Click.
-        Static mkTmpHeight As Integer = 0
+        ' The base height is captured on the first click of this handler or cmdUpDown_Click.
         If mkTmpHeight = 0 Then
             mkTmpHeight = fgTmp.Height
         End If
@@ -967,11 +966,10 @@ ErrHand:
     End Sub
 
     ''' <summary>
-    ''' Same toggle as fgTmp_Click, with its own captured base height.
+    ''' Same toggle as fgTmp_Click, with the same captured base height.
     ''' </summary>
     Private Sub cmdUpDown_Click(sender As Object, e As EventArgs) Handles cmdUpDown.Click
         On Error GoTo ErrHand
-        Static mkTmpHeight As Integer = 0
         If mkTmpHeight = 0 Then
             mkTmpHeight = fgTmp.Height
         End If

@@ -34,7 +34,9 @@ ErrorHand:
             cmdExit.Visible = True
         End If
         ' Hiding a modal form ends ShowDialog with Cancel, so a timeout or cmdExit returns False;
-        ' only cmdOK, whose DialogResult is OK, returns True.
+        ' only cmdOK, whose DialogResult is OK, returns True. A message still shown by ShowMsg or
+        ' ShowForm is hidden first, as ShowDialog refuses a visible form.
+        Me.Hide()
         If Me.ShowDialog() = Windows.Forms.DialogResult.OK Then
             ShowWait = True
         Else

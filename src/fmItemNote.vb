@@ -117,9 +117,9 @@ Public Class fmItemNote
 
         ' 顯示ItemNote
         Me.Refresh()
-        ' The grid is 6 columns by 10 rows. With a 463 x 625 panel, rows are Int(459 / 9) = 51
-        ' apart and columns Int(617 / 6) = 102 wide, so box 7 sits at Left 110, Top 71.
-        lliBTNHeight = Int((plItem.Height - 4) / 9) '每一行位置
+        ' The grid is 6 columns by 10 rows. With a 463 x 625 panel, rows are Int(459 / 10) = 45
+        ' apart and columns Int(617 / 6) = 102 wide, so box 7 sits at Left 110, Top 65.
+        lliBTNHeight = Int((plItem.Height - 4) / 10) '每一行位置
         lliChkWidth = Int((plItem.Width - 8) / 6) '橫行數
 
         lsFont = "Arial" '題名字型
@@ -229,23 +229,24 @@ Public Class fmItemNote
 
         Dim lsAddNote As String
         lsAddNote = ""
-        ' Prefixing "." makes every note start with ".", so ".note" matches whole entries. For
-        ' example, "-A.B" becomes "-.A.B", and clearing A gives "-B".
+        ' Wrapping in "." makes every note start and end with ".", so ".note." matches whole
+        ' entries. For example, "-A.B" becomes "-.A.B.", and clearing A gives "-B".
         If Microsoft.VisualBasic.Left(txtMenuNote.Text, 1) = "-" Then
-            lsAddNote = "-." & Mid(txtMenuNote.Text, 2)
+            lsAddNote = "-." & Mid(txtMenuNote.Text, 2) & "."
 
         Else
-            lsAddNote = "." & txtMenuNote.Text
+            lsAddNote = "." & txtMenuNote.Text & "."
         End If
 
-        lvN2 = "." & lvNote.Text
+        lvN2 = "." & lvNote.Text & "."
         lvPos = InStr(1, lsAddNote, lvN2)
         If lvPos < 1 Then
             GoTo go_exit
         End If
 
-        ' Replace removes every matching entry, but the charge is subtracted once.
-        lsAddNote = Replace(lsAddNote, lvN2, "")
+        ' Replace removes the first matching entry, and the charge is subtracted once.
+        lsAddNote = Replace(lsAddNote, lvN2, ".", 1, 1)
+        lsAddNote = Microsoft.VisualBasic.Left(lsAddNote, Len(lsAddNote) - 1)
         mvAddPrice = mvAddPrice - lvDP
         If Microsoft.VisualBasic.Left(lsAddNote, 1) = "-" Then
             txtMenuNote.Text = "-" & Mid(lsAddNote, 3)

@@ -519,7 +519,7 @@ Public Class fmList
             If saveInvE(moInvPrn, puOCheck, oFitsRS, lvItems, 0) = False Then
                 lvMsg = "電子發票寫入資料庫有問題,本交易無法開立發票"
                 frmMsg.ShowMsg(lvMsg, "", False)
-                WriteLog("ProcInvoice:" & vMsg)
+                WriteLog("ProcInvoice:" & lvMsg)
                 ' lvFirstNextNo still equals the invoice number saved above, because only the
                 ' paper path advances it before this point, so both deletes remove the rows just
                 ' written for this check.
@@ -667,7 +667,7 @@ Public Class fmList
                 ' target, so no continuation page is written.
                 If lvListNo < 1 Then
                     lvMsg = "發票資料錯誤:(RNo)無法作續頁處理"
-                    WriteAPLog(App.EXEName, "ProcInvoice", vMsg, Nothing)
+                    WriteAPLog(App.EXEName, "ProcInvoice", lvMsg, Nothing)
                     Exit Function
                 End If
                 lvInvoiceNo = uINVOICE.InvNo
@@ -676,7 +676,7 @@ Public Class fmList
                 lvSalesType = uINVOICE.Remark
 
                 For i = 2 To lvRows
-                    lvFirstNextNo = "XX00000000"
+                    lvFirstNextNo = GetSetting("BK3", "IP", "NextInvNo", "")
                     Select Case RightFS(lvFirstNextNo, 3)
                         Case "000", "250", "500", "750"
                             lvInvNo = GetSetting("BK3", "IP", "UpdInvNo", "")
@@ -701,7 +701,7 @@ Public Class fmList
 
                     If uINVOICE.AddNew(goFC) = False Then
                         lvMsg = "續頁發票檔無法存入" & uINVOICE.InvNo & uINVOICE.Remark
-                        WriteAPLog(App.EXEName, "ProcInvoice", vMsg, Nothing)
+                        WriteAPLog(App.EXEName, "ProcInvoice", lvMsg, Nothing)
                         Exit Function
                     End If
 
@@ -1071,7 +1071,7 @@ ErrorHandler:
                 lvLastMonth = ""
                 vSQL = "Select max(invno) as MaxNo "
                 vSQL = vSQL & " from invoice"
-                vSQL = vSQL & " Where OPDate > " & goFC.QuotDate(lvOPBDate)
+                vSQL = vSQL & " Where OPDate >= " & goFC.QuotDate(lvOPBDate)
                 oFitsRS = goFC.Execute(vSQL, 0)
                 If oFitsRS.EOF = False Then
                     lvLastMonth = LeftFS(oFitsRS.Item("MaxNo") & "", 2)
@@ -1651,7 +1651,9 @@ ErrorHandler:
 
                 ProcInvoice(oCheck, msChangeMsg, msInvBNo, msEDC_CardNo, "", "", "", "")
                 lvLastInvNo = GetSetting("BK3", "IP", "NextInvNo")
-                If lvLastInvNo = "" Then
+                If gvInvE = "Y" Then
+                    ' ProcInvoice has already taken the next range or asked for it.
+                ElseIf lvLastInvNo = "" Then
                     If ChangeNextInvNo() = False Then
                         mvPrintInvoice = "N"
                     End If
@@ -1834,7 +1836,7 @@ ErrorHandler:
         beContinue2 = True
 
         If beContinue1 = True Then
-            oOrderH.AddNew(goFC)
+            If oOrderH.AddNew(goFC) = False Then GoTo ExitProc
         End If
 
         oOrderI.OPDate = ""                  '未開發票: ProcInvoice 取 OPDate is NULL 的明細
@@ -1908,7 +1910,7 @@ ErrorHandler:
         ' This check runs after the commit. A False result here does not remove the rows already
         ' saved.
         If oOrderI.ListNo < 1 Then
-            lvError = True
+            lvError = False
             GoTo ExitProc
         End If
 

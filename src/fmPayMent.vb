@@ -158,7 +158,6 @@ ErrorHandler:
         Dim vCode As String
         Dim i As Integer
         Dim vMsg1 As String
-        mbOK = True
         If optCarrierType0.Checked = True Then
             mvCarrierType = "0"
         Else
@@ -233,6 +232,7 @@ ErrorHandler:
             vMsg1 = "愛心碼和載具號碼，只可擇一輸入"
             frmMsg.ShowMsg(vMsg1, "", False)
         Else
+            mbOK = True
             Me.Hide()
         End If
 ExitHandler:
@@ -264,6 +264,7 @@ ErrorHandler:
         mvCarrierType = "0"
         lblCarrierCode.Text = ""
         lblInvBNo.Text = ""
+        txtLoveCode.Text = ""
         cmdCashPay.Visible = True
         fmList.ACCEPT_BILL = 0
         fmList.ACCEPT_COIN = 0
@@ -283,6 +284,7 @@ ErrorHandler:
             psInvBNo = lblInvBNo.Text
             psCarrierType = mvCarrierType
             psCarrierCode = lblCarrierCode.Text
+            psLoveCode = txtLoveCode.Text
             psPayType = msPayType
             psChangeMsg = msChangeMsg
             ShowPay = True

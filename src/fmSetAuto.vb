@@ -30,7 +30,8 @@ Public Class fmSetAuto
             ' The first level is entered before the dialog opens. Next is shown only when
             ' NextLevel reports more levels.
             cmdNext.Visible = _SetItems.NextLevel()
-
+            cmdPageDown.Visible = _SetItems.CurrentLevel.GotoFirstPage()
+            cmdPageUP.Visible = False
             DisplayPage()
         End If
 
@@ -62,9 +63,8 @@ Err_Handler:
         Dim i, l, o As Integer
         mLevel = _SetItems.CurrentLevel
         o = mLevel.Pages
-        cmdPageDown.Visible = True
-        cmdPageUP.Visible = True
-        ' Only a single-page level hides the paging buttons. Any level with more pages shows both.
+        ' A single-page level hides the paging buttons. Otherwise ShowForm and the level and page
+        ' handlers set them for the page shown.
         If o = 1 Then
             cmdPageDown.Visible = False
             cmdPageUP.Visible = False
@@ -179,6 +179,7 @@ Err_Handler:
             mQtyTextList(i).Visible = False
         Next
         txtSetQty.Text = "1"
+        chkOrderS2.Checked = False
     End Sub
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
@@ -332,9 +333,9 @@ Err_Handler:
         Dim psInput As String = ""
         If frmNumKey.ShowInput(psInput, _T("請輸入主餐數量", ""), "") = True Then
 
-            ' Val turns non-numeric or empty input into 0, so that input is rejected with the zero
-            ' message. A fractional entry is rounded by CInt: 2.7 becomes 3 and 2.5 becomes 2.
-            If Val(psInput) = 0 Then
+            ' A fractional entry is rounded by CInt: 2.7 becomes 3 and 2.5 becomes 2. Input that
+            ' rounds to 0 or below, non-numeric or empty input included, gets the zero message.
+            If CInt(Val(psInput)) <= 0 Then
                 frmSure.ShowMsg(_T("主餐數量不可為零", ""), _T("請輸入主餐數量", ""), "N", "", "")
             Else
                 _SetItems.Qty = CInt(Val(psInput))

@@ -309,7 +309,7 @@ Err_Exit:
                 Dim lors As FitsRS
                 vSQL = "Select max(invno) as MaxNo "
                 vSQL = vSQL & " from invoice"
-                vSQL = vSQL & " Where OPDate > " & FitsDB.goFC.QuotDate(ldYesterday)
+                vSQL = vSQL & " Where OPDate >= " & FitsDB.goFC.QuotDate(ldYesterday)
                 lors = FitsDB.goFC.Execute(vSQL, 0)
                 If Not lors.EOF Then
                     lsInvbTerm = LeftFS(lors("MaxNo") & "", 2)

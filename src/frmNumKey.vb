@@ -69,6 +69,7 @@ Public Class frmNumKey
         End If
         txtKey.Text = psDefault
         If psDefault <> "" Then txtKey.SelectAll()
+        cmdNum00.Text = "00"
         txtKey.PasswordChar = ""
         txtKey.Select()
         oResult = Me.ShowDialog()
@@ -91,6 +92,7 @@ Public Class frmNumKey
         ' The caption of this button persists on a reused instance until another Input call sets
         ' it again.
         cmdNum00.Text = "00"
+        txtKey.Text = ""
         txtKey.PasswordChar = "*"
         oResult = Me.ShowDialog()
         If oResult = Windows.Forms.DialogResult.OK Then

@@ -238,7 +238,7 @@ L0:
         Exit Sub
 L1:
         ErrorProc("cmdOK_Click")
-        Resume Next
+        Resume L0
     End Sub
     Private Sub cmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExit.Click
         PickCode = ""

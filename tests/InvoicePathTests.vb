@@ -17,7 +17,7 @@ Public Class InvoicePathTests
         goFC.Query("INSERT INTO MENUTYPE (TypeNo, TypeName, Remark, Price1Cap, Price2Cap, Price3Cap, Discount) VALUES (1, 'N', '', '', '', '', 0)")
         goFC.Query("INSERT INTO MENUITEM (TypeNo, ItemNo, ItemName, ItemType, Price1, Price2, Price3, KPType, ItemCode, AvailQty, AvailTime, CtrlFlag, Remark, OpenCode) VALUES " &
                    "(1, 1, '牛肉麵', '', 120, 0, 0, '', 'A1', 0, '', '', '', ''), (1, 2, '紅茶', '', 30, 0, 0, '', 'A2', 0, '', '', '', '')")
-        goFC.Query("INSERT INTO PARAM VALUES ('InvE', 'Y'), ('StoreID', 'S01')")
+        goFC.Query("INSERT INTO PARAM VALUES ('InvE', 'Y'), ('StoreID', 'S01'), ('InvHeadSkip', '2'), ('InvTailJump', '3')")
         AVM03.bmBK3.InitBK3()
         AVM03.bmBK3.gvNoByDate = "20261215"
         Dim oList As AVM03.fmList = Nothing
@@ -54,7 +54,9 @@ Public Class InvoicePathTests
     <Fact>
     Public Sub AP7_EInvoiceRowsFilesAndPrint()
         Dim lsCheckNo As String = ""
-        PayOrder("Y", lsCheckNo)
+        Dim s = PayOrder("Y", lsCheckNo)
+        Assert.StartsWith(AVM03.frmTM88.ESC_INIT & ChrW(27) & "d" & ChrW(2), s)   'head skip, then the tail feed
+        Assert.EndsWith(ChrW(27) & "d" & ChrW(3) & AVM03.frmTM88.ESC_CUT, s)
         Dim rs = goFC.Query("SELECT LineText FROM INVE WHERE InvNo = ? AND ListNo > 0 ORDER BY ListNo", "AB00000050")
         Assert.Equal("牛肉麵:1:114.2857: :120", rs("LineText"))                  'buyer: prices before tax
         Assert.Equal("12345675", goFC.Query("SELECT LineText FROM INVE WHERE LineType = 'BNO'")("LineText"))

@@ -87,3 +87,25 @@ Public Class InvNumberTests
         Assert.Equal("InvNext", GetSetting("BK3", "IP", "POS"))
     End Sub
 End Class
+
+Public Class InvTermTests
+    Inherits InvoiceFixture
+
+    <Fact>
+    Public Sub FirstDayOfOddMonth_WarnsOfTheUnchangedTrack()
+        For Each kv In {"InvPrintType=T70E2", "InvPrintPort=COM9", "NextInvNo=AB00000011"}
+            SaveSetting("BK3", "IP", Split(kv, "=")(0), Split(kv, "=")(1))
+        Next
+        goFC.Query("INSERT INTO INVOICE (InvNo, OPDate) VALUES ('AB00000010', '2026/12/31')")     'the last day of the old period
+        gOPDate = "2027/01/01" : AVM03.bmBK3.gvInvE = ""
+        Dim lMsgs As New List(Of String)
+        Answering(Sub(f)
+                      lMsgs.Add(CType(f, AVM03.frmMsg).lblMsg.Text) : f.Close()
+                  End Sub, Sub()
+                               For Each o As Object In {AVM03.My.MyProject.Forms.fmWelcome, AVM03.My.MyProject.Forms.fmList}    'at the start and on the order list
+                                   o.GetType().GetMethod("initInvSetting", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(o, Nothing)
+                               Next
+                           End Sub)
+        Assert.Equal(2, lMsgs.FindAll(Function(m) m.StartsWith("發票字軌檢查")).Count)
+    End Sub
+End Class

@@ -107,6 +107,15 @@ Public Class JobTests
         Assert.Equal("Egg", oList.fgTmp(1, AVM03.fmList.FGTMP_ItemNote) & "")
         Assert.Equal("100", oList.fgTmp(1, AVM03.fmList.FGTMP_Price) & "")
         Assert.Equal(100, oList.getTotal())
+
+        FitsDB.goFC.Query("INSERT INTO MENUNOTE (TypeNo, ListNo, ItemNote, Remark) VALUES (1001, 1, 'Ice', 'Tea'), (1001, 2, 'Iced', 'Tea')")
+        Dim lsNote As String = "", lsAdd As String = ""
+        Answering(Sub(f)
+                      Dim lBoxes As Object = CType(f, AVM03.fmItemNote).plItem.Controls
+                      lBoxes(0).Checked = True : lBoxes(1).Checked = True : lBoxes(0).Checked = False   'a note that starts the other cleared
+                      Tap(CType(f, AVM03.fmItemNote).cmdOK)
+                  End Sub, Sub() AVM03.My.MyProject.Forms.fmItemNote.ShowForm("1001", lsNote, lsAdd, "Tea"))    'as fmSetAuto asks for a set's item
+        Assert.Equal("Iced", lsNote)
     End Sub
 
     <Fact>

@@ -52,14 +52,18 @@ Public Class OrderTests
         AVM03.bmAVM.msTblName = "T" : AVM03.bmAVM.msTblNo = "1" : AVM03.bmAVM.msAreaNo = "1"
         AVM03.bmBK3.gPOSID = "P07" : AVM03.bmBK3.gvNoByDate = "20261215"
         Dim bSaved As Boolean
-        WithDialogs(Sub() bSaved = oList.SaveOrderCheck() AndAlso oList.SaveOrderCheck())
+        WithDialogs(Sub()
+                        bSaved = oList.SaveOrderCheck()
+                        oList.AddOrderTmp(1, "Plain", oGrid)
+                        bSaved = bSaved AndAlso oList.SaveOrderCheck()
+                    End Sub)
         Assert.True(bSaved)
         Dim lRs = FitsDB.goFC.Execute("SELECT CheckNo, CheckAmt FROM OCHECK ORDER BY CheckNo", 0)
         Assert.Equal("261215070001", lRs("CheckNo") & "")                        'date, POS, sequence
         Assert.Equal(158, CInt(lRs("CheckAmt")))
         lRs.MoveNext()
         Assert.Equal("261215070002", lRs("CheckNo") & "")
-        Assert.Equal("2", FitsDB.goFC.Execute("SELECT COUNT(*) AS n FROM ORDERI", 0)("n") & "")   'items saved once
+        Assert.Equal("3", FitsDB.goFC.Execute("SELECT COUNT(*) AS n FROM ORDERI", 0)("n") & "")   'items saved once
     End Sub
 
     <Fact>
@@ -109,5 +113,53 @@ Public Class OrderTests
         oSet.Qty = 2
         Assert.Equal(AVM03.CompareResult.equal, oLV.CheckQty(1))
         Assert.Equal(AVM03.CompareResult.small, oLV.CheckQty(0))
+    End Sub
+
+    <Fact>
+    Public Sub SetMeal_SidesOnlyThenUnusedRowsServedLaterCopiesAndQuantityInput()
+        FitsDB.goFC.Query("INSERT INTO MENUITEM (TypeNo, ItemNo, ItemName, ItemType, Price1, Price2, Price3, KPType, ItemCode, AvailQty, AvailTime, CtrlFlag, Remark, OpenCode) VALUES " &
+                          "(1101, 3, 'Soup', 'Q1', 0, 0, 0, '', 'C', 0, '', 'LV1', 'X', ''), (1101, 1, '稍後Cake', '', 0, 0, 0, '', 'Y', 0, '', 'LV3', 'SetA', '')")
+        Dim oList = AVM03.My.MyProject.Forms.fmList
+        Dim fOrder = Sub() oList.AddOrderTmp(2, "SetA", AVM03.My.MyProject.Forms.fmAVM03.fgTmp)
+        oList.fgTmp.Rows = 1
+        Dim n As Integer = 0
+        Answering(Sub(f)
+                      If TypeOf f Is AVM03.fmItem Then Tap(CType(f, AVM03.fmItem).cmdN02) : Tap(CType(f, AVM03.fmItem).cmdOK) : Exit Sub
+                      If TypeOf f Is AVM03.frmSure Then f.Close() : Exit Sub
+                      Dim sa = CType(f, AVM03.fmSetAuto)
+                      sa.chkOrderS2.Checked = True
+                      n += 1
+                      Tap({sa.cmdItem01, sa.cmdItem02, sa.cmdOK}(Math.Min(n, 3) - 1))           'Tea, then Cola (+20)
+                  End Sub, fOrder)
+        Assert.Equal("Tea,0", oList.fgTmp(1, AVM03.fmList.FGTMP_ItemName) & "," & oList.fgTmp(1, AVM03.fmList.FGTMP_Amt))
+        Assert.Equal(20, oList.getTotal())                                      'sides only: Cola keeps its price
+
+        oList.fgTmp.Rows = 1                                                    'the next set has its set row again
+        Dim lsQtyAfterInput As String = ""
+        n = 0
+        Answering(Sub(f)
+                      If TypeOf f Is AVM03.fmItem Then
+                          Tap(CType(f, AVM03.fmItem).cmdN02) : Tap(CType(f, AVM03.fmItem).cmdOK)        '2 sets
+                      ElseIf TypeOf f Is AVM03.frmNumKey Then
+                          CType(f, AVM03.frmNumKey).txtKey.Text = "0.4" : Tap(CType(f, AVM03.frmNumKey).cmdOK)
+                      ElseIf TypeOf f Is AVM03.frmSure Then
+                          f.Close()
+                      ElseIf lsQtyAfterInput = "" Then
+                          lsQtyAfterInput = "asked"
+                          Tap(CType(f, AVM03.fmSetAuto).cmdQty)
+                      Else
+                          If lsQtyAfterInput = "asked" Then lsQtyAfterInput = CType(f, AVM03.fmSetAuto).txtSetQty.Text
+                          n += 1
+                          Tap(If(n < 3, CType(f, AVM03.fmSetAuto).cmdItem02, CType(f, AVM03.fmSetAuto).cmdOK))    'Cola, once a set
+                      End If
+                  End Sub, fOrder)
+        Assert.Equal("2", lsQtyAfterInput)                                       'a quantity rounding to 0 is refused
+        Dim lsRows As New List(Of String)
+        For r = 1 To oList.fgTmp.Rows - 1
+            Assert.Equal(CStr(r), oList.fgTmp(r, AVM03.fmList.FGTMP_ListNo) & "")    'served-later copies numbered on
+            lsRows.Add(oList.fgTmp(r, AVM03.fmList.FGTMP_ItemName) & "," & oList.fgTmp(r, AVM03.fmList.FGTMP_Qty))
+        Next
+        Assert.Equal({"SetA,2", "Cola,2", "Fries,2", "稍後Cake,1", "稍後Cake,1"}, lsRows)    'no unused Soup
+        Assert.Equal(340, oList.getTotal())
     End Sub
 End Class

@@ -191,6 +191,37 @@ Public Class PaymentTests
         Dim liPaid, c50, c10, c05, c01 As Integer
         Assert.True(AVM03.bmAVM03.AcceptPay(166, liPaid, c50, c10, c05, c01))
         Assert.Equal({166, 1, 1, 1, 1}, {liPaid, c50, c10, c05, c01})
+        mSim.StandardInput.WriteLine("bill 100")
+        Assert.True(AVM03.bmAVM03.L70Accept(100, liPaid))                        'bills only: the full amount is a success
+        Assert.Equal(100, liPaid)
+    End Sub
+
+    <Fact>
+    Public Sub NotInstalledMessageUp_LinePayStillAsksFirst()
+        Tap(AVM03.My.MyProject.Forms.fmPayMent.cmdUCardPay)                       'its message stays up for a while
+        Dim lbOK As Boolean = True
+        Answering(Sub(f) Tap(CType(f, AVM03.fmAvmMsg).cmdExit),
+                  Sub() lbOK = AVM03.My.MyProject.Forms.fmAvmMsg.ShowWait("本次點單共計155元", False))
+        Assert.False(lbOK)
+    End Sub
+
+    <Fact>
+    Public Sub SilentDevices_AreNotReportedReady()
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)         'takes the connection, never answers
+        l.Start()
+        IO.File.WriteAllText(gINIFile, "[PORT]" & vbCrLf & "COM2=127.0.0.1:" & CType(l.LocalEndpoint, Net.IPEndPoint).Port & vbCrLf &
+                             "COM5=127.0.0.1:" & CType(l.LocalEndpoint, Net.IPEndPoint).Port & vbCrLf)
+        AVM03.bmAVM03.giPayTimeOut = 1
+        Try
+            Assert.NotEqual("", AVM03.bmAVM03.CheckEpsonERR("COM2"))              'the system test's printer check
+            Assert.False(AVM03.bmAVM03.CheckEpson("COM2"))
+            Dim t = Threading.Tasks.Task.Run(Function() AVM03.bmAVM03.CheckNDE())
+            Assert.True(t.Wait(20000), "the note dispenser check still waits")
+            Assert.False(t.Result)
+        Finally
+            AVM03.bmAVM03.giPayTimeOut = 90
+            l.Stop()
+        End Try
     End Sub
 
     <Fact>

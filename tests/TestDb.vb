@@ -33,12 +33,22 @@ Public Module TestDb
         GetType(Windows.Forms.Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(pCtl, {EventArgs.Empty})
     End Sub
 
-    ' Runs pAct while a timer hands each modal dialog it opens to pAnswer.
+    ' Runs pAct while a timer hands each modal dialog it opens (the one on top) to pAnswer, after
+    ' the tick: Mono fires no tick while one runs, so a dialog that an answer opens is answered too.
     Public Sub Answering(ByVal pAnswer As Action(Of Windows.Forms.Form), ByVal pAct As Action)
         Dim t As New Windows.Forms.Timer With {.Interval = 200}
+        Dim lbBusy As Boolean = False
         AddHandler t.Tick, Sub()
+                               If lbBusy Then Exit Sub
                                For Each f As Windows.Forms.Form In Windows.Forms.Application.OpenForms
-                                   If f.Visible AndAlso f.Modal Then pAnswer(f) : Exit For
+                                   If f.Visible AndAlso f.Modal AndAlso f.Enabled Then
+                                       lbBusy = True
+                                       f.BeginInvoke(New Action(Sub()
+                                                                    lbBusy = False
+                                                                    pAnswer(f)
+                                                                End Sub))
+                                       Exit For
+                                   End If
                                Next
                            End Sub
         t.Start()
