@@ -77,45 +77,29 @@ Public Class PaymentTests
     ''' </summary>
     Private Shared Function Customer(ByVal psPay As String, ByVal psCode As String, ByVal pAct As Action) As List(Of String)
         Dim lMsgs As New List(Of String)
-        Dim lbPaid As Boolean = False, lbBusy As Boolean = False
-        Dim t As New Windows.Forms.Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               Dim f As Windows.Forms.Form = Nothing
-                               For Each o As Windows.Forms.Form In Windows.Forms.Application.OpenForms
-                                   If o.Visible AndAlso o.Modal AndAlso o.Enabled Then f = o
-                               Next
-                               If f Is Nothing OrElse lbBusy Then Exit Sub
-                               Dim b As Windows.Forms.Button = Nothing
-                               If TypeOf f Is AVM03.fmPayMent Then
-                                   Dim p = CType(f, AVM03.fmPayMent)
-                                   If lbPaid AndAlso lMsgs.Count = 0 Then Exit Sub     'the printer check before the first message
-                                   If lbPaid Then lMsgs.Add("(payment screen still up)")
-                                   b = If(lbPaid, p.cmdExit, If(psPay = "cash", p.cmdCashPay, p.cmdLinePay))
-                                   lbPaid = True
-                               ElseIf TypeOf f Is AVM03.frmANumKey Then
-                                   CType(f, AVM03.frmANumKey).txtKey.Text = psCode
-                                   b = CType(f, AVM03.frmANumKey).cmdOK
-                               ElseIf TypeOf f Is AVM03.fmAvmMsg Then
-                                   lMsgs.Add(CType(f, AVM03.fmAvmMsg).txtMsg.Text)
-                                   b = CType(f, AVM03.fmAvmMsg).cmdOK
-                               ElseIf TypeOf f Is AVM03.frmMsg Then
-                                   lMsgs.Add(CType(f, AVM03.frmMsg).lblMsg.Text)
-                                   b = CType(f, AVM03.frmMsg).cmdOK
-                               Else
-                                   b = CType(f, AVM03.fmItem).cmdOK
-                               End If
-                               lbBusy = True                   'Mono fires no tick while one runs: click after it
-                               f.BeginInvoke(New Action(Sub()
-                                                            lbBusy = False
-                                                            b.PerformClick()
-                                                        End Sub))
-                           End Sub
-        t.Start()
-        Try
-            pAct()
-        Finally
-            t.Stop()
-        End Try
+        Dim lbPaid As Boolean = False
+        Answering(Sub(f)
+                      Dim b As Windows.Forms.Button = Nothing
+                      If TypeOf f Is AVM03.fmPayMent Then
+                          Dim p = CType(f, AVM03.fmPayMent)
+                          If lbPaid AndAlso lMsgs.Count = 0 Then Exit Sub     'the printer check before the first message
+                          If lbPaid Then lMsgs.Add("(payment screen still up)")
+                          b = If(lbPaid, p.cmdExit, If(psPay = "cash", p.cmdCashPay, p.cmdLinePay))
+                          lbPaid = True
+                      ElseIf TypeOf f Is AVM03.frmANumKey Then
+                          CType(f, AVM03.frmANumKey).txtKey.Text = psCode
+                          b = CType(f, AVM03.frmANumKey).cmdOK
+                      ElseIf TypeOf f Is AVM03.fmAvmMsg Then
+                          lMsgs.Add(CType(f, AVM03.fmAvmMsg).txtMsg.Text)
+                          b = CType(f, AVM03.fmAvmMsg).cmdOK
+                      ElseIf TypeOf f Is AVM03.frmMsg Then
+                          lMsgs.Add(CType(f, AVM03.frmMsg).lblMsg.Text)
+                          b = CType(f, AVM03.frmMsg).cmdOK
+                      Else
+                          b = CType(f, AVM03.fmItem).cmdOK
+                      End If
+                      b.PerformClick()
+                  End Sub, pAct)
         Return lMsgs
     End Function
 
