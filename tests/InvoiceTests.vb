@@ -93,6 +93,7 @@ Public Class InvTermTests
 
     <Fact>
     Public Sub FirstDayOfOddMonth_WarnsOfTheUnchangedTrack()
+        Dim lForms As Object() = {AVM03.My.MyProject.Forms.fmWelcome, AVM03.My.MyProject.Forms.fmList}    'made (and set up) before the day
         For Each kv In {"InvPrintType=T70E2", "InvPrintPort=COM9", "NextInvNo=AB00000011"}
             SaveSetting("BK3", "IP", Split(kv, "=")(0), Split(kv, "=")(1))
         Next
@@ -100,9 +101,9 @@ Public Class InvTermTests
         gOPDate = "2027/01/01" : AVM03.bmBK3.gvInvE = ""
         Dim lMsgs As New List(Of String)
         Answering(Sub(f)
-                      lMsgs.Add(CType(f, AVM03.frmMsg).lblMsg.Text) : f.Close()
+                      lMsgs.Add(CType(f, AVM03.frmMsg).lblMsg.Text) : Tap(CType(f, AVM03.frmMsg).cmdOK)
                   End Sub, Sub()
-                               For Each o As Object In {AVM03.My.MyProject.Forms.fmWelcome, AVM03.My.MyProject.Forms.fmList}    'at the start and on the order list
+                               For Each o As Object In lForms                                  'at the start and on the order list
                                    o.GetType().GetMethod("initInvSetting", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(o, Nothing)
                                Next
                            End Sub)
