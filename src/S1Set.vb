@@ -61,7 +61,7 @@ Public Class S1Set
                    " From MENUITEM " & _
                    " WHERE ( TypeNo = " & Val(psTypeNo) & _
                    "       OR TypeNo >= " & _
-                    Val(AUTOSET_TYPE) & " )" & _
+                    AUTOSET_TYPE & " )" & _
                    "    AND ItemType <> 'S1'" & _
                    "    AND ItemType <> 'SN'" & _
                    "    And ( CtrlFlag like 'LV%' or CtrlFlag = '' )" & _
@@ -72,7 +72,6 @@ Public Class S1Set
         Dim liIdx As Integer = 0
         While Not rs.EOF
             Dim lsID As String = rs("CtrlFlag")
-            Dim liCount As Integer = Val(rs("RecCnt"))
             Dim sl As New S1LV(lsID, Me)
             ' A level beyond the listed limits gets 0, which CheckQty treats as no limit.
             If liIdx < pasLimitsArray.Count Then
@@ -164,16 +163,16 @@ Public Class S1Set
         Dim dTotalAmt As Decimal
         Dim dB As Decimal
         Dim dC As Decimal
-        Const COL_Q = 3, COL_B As Integer = 4, COL_ITEMNAME As Integer = 5, CLR_PRICE As Integer = 6
+        Const COL_Q = 3, COL_B As Integer = 4, COL_PRICE As Integer = 5
         ' The set's own row is the last grid row. Its index is kept so the added amounts can be
         ' applied after the item lines follow it.
         Dim pS1Row As Integer = pGrid.Rows - 1
         If _orderS2 Then
             pGrid.RemoveItem(pGrid.Rows - 1)
         Else
-            ' The value in the set row's COL_ITEMNAME column is used as the unit price and
+            ' The value in the set row's COL_PRICE column is used as the unit price and
             ' multiplied by the set quantity.
-            dC = ValFS(CStr(pGrid(pGrid.Rows - 1, COL_ITEMNAME)))
+            dC = ValFS(CStr(pGrid(pGrid.Rows - 1, COL_PRICE)))
             dB = dC * Qty
             pGrid(pGrid.Rows - 1, COL_Q) = Qty
             pGrid(pGrid.Rows - 1, COL_B) = dB
@@ -209,9 +208,9 @@ Public Class S1Set
             Next
         Next
         If Not dTotalAmt = 0 Then
-            dC = ValFS(CStr(pGrid(pS1Row, COL_ITEMNAME))) + dTotalAmt / Qty
-            pGrid(pS1Row, COL_ITEMNAME) = dC
-            pGrid(pS1Row, COL_B) = dC * ValFS(CStr(pGrid(pS1Row, 3)))
+            dC = ValFS(CStr(pGrid(pS1Row, COL_PRICE))) + dTotalAmt / Qty
+            pGrid(pS1Row, COL_PRICE) = dC
+            pGrid(pS1Row, COL_B) = dC * ValFS(CStr(pGrid(pS1Row, COL_Q)))
         End If
     End Sub
 End Class
@@ -444,8 +443,8 @@ Public Class S1LV
         Dim iNewQty As Integer = Qty + piAddQty
         ' The allowed total scales with the number of sets. For example, limit 2 with 3 sets
         ' allows 6, so 5 selected plus 2 added fails and the message is shown.
-        Dim iTotoalLimits As Integer = LimitsCount * _S1Item.Qty
-        If iNewQty > iTotoalLimits Then
+        Dim iTotalLimits As Integer = LimitsCount * _S1Item.Qty
+        If iNewQty > iTotalLimits Then
             Dim lsMsg As String = ""
             lsMsg &= bmBase._T("輸入的數量不符", "") & vbNewLine
             lsMsg &= bmBase._T("您點的套餐共", "") & _S1Item.Qty & bmBase._T("份", "") & vbNewLine
@@ -454,7 +453,7 @@ Public Class S1LV
             frmSure.ShowMsg(lsMsg, "", "N", "", "")
             Return CompareResult.big
         End If
-        If iNewQty = iTotoalLimits Then
+        If iNewQty = iTotalLimits Then
             Return CompareResult.equal
         End If
         Return CompareResult.small
