@@ -126,7 +126,7 @@ Public Class OrderItem
 
     Public Sub AddOrderTmp(ByVal psTypeNo As String, ByVal piSetQty As Integer, ByRef pGrid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic) Implements ISetItem.AddOrderTmp
         Dim lnSeq, lnOrgQty As Integer
-        ' The grid Tag holds the first row of this order. Column 0 numbers rows from it.
+        ' The grid Tag holds the first row of this order. Column FGTMP_ListNo numbers rows from it.
         Dim lnFromRow As Integer = CInt(ValFS(pGrid.Tag))
         ' Any item type other than S2 or SX is rewritten to S2 on this object, not only in the
         ' grid row.
@@ -175,7 +175,7 @@ Public Class OrderItem
         pGrid.AddItem(lsLine)
         For lnSeq = 1 To lnOrgQty
             pGrid.AddItem(lsLine)
-            pGrid.Item(pGrid.Rows - 1, 0) = pGrid.Rows - 1 - lnFromRow
+            pGrid.Item(pGrid.Rows - 1, fmList.FGTMP_ListNo) = pGrid.Rows - 1 - lnFromRow
         Next
     End Sub
 

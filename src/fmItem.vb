@@ -43,8 +43,6 @@ Err_Handler:
     Public Function ShowInput(ByRef psQty As String, ByRef psNote As String, piTypeNo As Integer, psItemName As String _
                               , psItemCode As String, psCtrlFlag As String, psPrice1 As String) As Boolean
         On Error GoTo Err_Handler
-        Dim sErrMsg As String = ""
-        Dim sDummy As String = ""
         miTypeNo = piTypeNo
         msItemName = psItemName
         msCtrlFlag = psCtrlFlag

@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 Public Class fmItemNote
 
     ''' <summary>
-    ''' Shared, so a kept note outlives this form and is restored by the next instance's InitFom. OK
+    ''' Shared, so a kept note outlives this form and is restored by the next instance's InitForm. OK
     ''' sets or clears it and Cancel always clears it.
     ''' </summary>
     Private Shared msReserve As String = ""
@@ -59,7 +59,7 @@ Public Class fmItemNote
             mItemNoteList.Add(lbyMenuNote)
             lo.MoveNext()
         End While
-        Call InitFom()
+        Call InitForm()
 
         liReturn = Me.ShowDialog()
 
@@ -74,7 +74,7 @@ Public Class fmItemNote
 
     End Function
 
-    Private Sub InitFom()
+    Private Sub InitForm()
         Dim lsFont As String
         Dim liSize As Integer
         Dim i As Integer

@@ -6,16 +6,13 @@ Public Class fmSetAuto
     Dim msItemName As String = ""
     Public Function ShowForm(ByVal psTypeNo As String, ByVal psItemName As String, ByVal piQty As Integer, ByRef pGrid As C1.Win.C1FlexGrid.Classic.C1FlexGridClassic) As Boolean
         On Error GoTo Err_Handler
-        Dim sItemNote, spItemNote As String
         Dim bSuccess As Boolean = False
-        sItemNote = ""
-        spItemNote = ""
         lblItemName.Text = psItemName
         msTypeNo = psTypeNo
         msItemName = psItemName
 
         ' Must run before DisplayPage, which indexes into the slot lists built here.
-        InitFom()
+        InitForm()
         cmdPrev.Visible = False
         cmdNext.Visible = False
         _SetItems = New S1Set(psTypeNo, psItemName)
@@ -60,12 +57,11 @@ Err_Handler:
     Private Sub DisplayPage()
         Dim mItem As ISetItem
         Dim mLevel As S1LV
-        Dim i, l, o As Integer
+        Dim i As Integer
         mLevel = _SetItems.CurrentLevel
-        o = mLevel.Pages
         ' A single-page level hides the paging buttons. Otherwise ShowForm and the level and page
         ' handlers set them for the page shown.
-        If o = 1 Then
+        If mLevel.Pages = 1 Then
             cmdPageDown.Visible = False
             cmdPageUP.Visible = False
         End If
@@ -79,7 +75,6 @@ Err_Handler:
             mItem = mLevel(i)
             ' An empty position on this page leaves its slot hidden.
             If mItem Is Nothing Then Continue For
-            l = mItem.ItemNo
             mButtonList(i).Visible = True
             mQtyTextList(i).Visible = True
             mButtonList(i).BackColor = mItem.Color
@@ -97,7 +92,7 @@ Err_Handler:
             mQtyTextList(i).Tag = mItem
         Next
     End Sub
-    Private Sub InitFom()
+    Private Sub InitForm()
         Dim i As Integer
 
         ' Both lists are cleared before filling, so calling ShowForm again on the same instance
@@ -215,7 +210,7 @@ Err_Handler:
                                                                                                    cmdItem15.Click, cmdItem14.Click, cmdItem13.Click, cmdItem12.Click, cmdItem11.Click, _
                                                                                                    cmdItem10.Click, cmdItem09.Click, cmdItem08.Click, cmdItem07.Click, cmdItem06.Click, _
                                                                                                    cmdItem05.Click, cmdItem04.Click, cmdItem03.Click, cmdItem02.Click, cmdItem01.Click
-        Dim sItemNote, spItemNote As String
+        Dim sAddPrice, spItemNote As String
         Dim oButton As Button
         Dim mItem As ISetItem
         On Error GoTo Err_Handler
@@ -246,15 +241,15 @@ Err_Handler:
             If fs.EOF = False Then
                 ' The picker opens only when some note exists. The item keeps its old note unless
                 ' the picker returns True.
-                If fmItemNote.ShowForm("1001", spItemNote, sItemNote, mItem.ItemName) = True Then
+                If fmItemNote.ShowForm("1001", spItemNote, sAddPrice, mItem.ItemName) = True Then
                     mItem.ItemNote = spItemNote
                 End If
             End If
 
         End If
 
-        ' NeedQty adds one and moves on by itself: to the next level if Next is showing, otherwise
-        ' through OK, which closes the dialog. Any result other than NeedQty or NormalQty leaves
+        ' equal adds one and moves on by itself: to the next level if Next is showing, otherwise
+        ' through OK, which closes the dialog. Any result other than equal or small leaves
         ' the quantity unchanged.
         Select Case mItem.LVITem.CheckQty(1)
             Case CompareResult.equal
