@@ -132,18 +132,16 @@ Public Class fmList
         beContinue1 = False : beContinue2 = False
 
         vSQL = ""
-        Dim lvHGONo As String = pvHGONo
         Dim lvInvoiceNo As String
         Dim lvInvData As String
         Dim lvInvE_PrintBuyer As String
-        Dim lvCDS_Remark As String = pvTotalDscp
-        Dim lvListNo As Long
+        Dim lvRNo As Long
         Dim lvRows As Integer
         Dim lvInvNo_Loop As String
         Dim lvOrderSQL As String
         Dim i As Integer
         Dim lvInvSCharge As Object
-        Dim lvSumDiscount As Decimal
+        Dim lvSumSCharge As Decimal
         Dim lvSalesType As String
         Dim lvPrintDetail As String
 
@@ -183,7 +181,6 @@ Public Class fmList
                 lvPreTaxInvAmt = Math.Round(puOCheck.CheckAmt / 1.05, 0)
                 lvTaxAmt = puOCheck.CheckAmt - lvPreTaxInvAmt
                 lvInvSCharge = puOCheck.Service
-                lvTaxAmt = lvTaxAmt
             Case Else
                 lvInvSCharge = 0
                 lvTaxAmt = puOCheck.Tax
@@ -400,7 +397,7 @@ Public Class fmList
         End If
         moInvPrn.VIPInfo = lvPayMsg
 
-        moInvPrn.HGONo = lvHGONo
+        moInvPrn.HGONo = pvHGONo
 
         moInvPrn.InvNO = uINVOICE.InvNo
         lvDebug = "moInvPrn.InvNo=" & moInvPrn.InvNO
@@ -662,16 +659,16 @@ Public Class fmList
             ' The first row is then zeroed by RNo and InvNo.
             lvRows = moInvPrn.PageCount
             If lvRows > 1 Then    '續頁...
-                lvListNo = uINVOICE.RNo
+                lvRNo = uINVOICE.RNo
                 ' The update that zeroes the first page needs its RNo. Below 1 there is no row to
                 ' target, so no continuation page is written.
-                If lvListNo < 1 Then
+                If lvRNo < 1 Then
                     lvMsg = "發票資料錯誤:(RNo)無法作續頁處理"
                     WriteAPLog(App.EXEName, "ProcInvoice", lvMsg, Nothing)
                     Exit Function
                 End If
                 lvInvoiceNo = uINVOICE.InvNo
-                lvSumDiscount = uINVOICE.SCharge
+                lvSumSCharge = uINVOICE.SCharge
                 lvSumAmt = uINVOICE.InvAmt
                 lvSalesType = uINVOICE.Remark
 
@@ -690,7 +687,7 @@ Public Class fmList
                     uINVOICE.InvNo = lvFirstNextNo
                     uINVOICE.SCharge = 0
                     If i = lvRows Then
-                        uINVOICE.SCharge = lvSumDiscount
+                        uINVOICE.SCharge = lvSumSCharge
                         uINVOICE.InvAmt = lvSumAmt
                         uINVOICE.Remark = lvSalesType
                     Else
@@ -714,7 +711,7 @@ Public Class fmList
                 Next i
 
                 vSQL = "Update Invoice Set SCharge = 0, InvAmt = 0 , Remark = '過次頁' "
-                vSQL = vSQL & " Where RNo = " & lvListNo
+                vSQL = vSQL & " Where RNo = " & lvRNo
                 vSQL = vSQL & "   And InvNo = " & QuotStr(lvInvoiceNo, False)
                 goFC.Execute(vSQL, 0)
             End If
@@ -869,17 +866,17 @@ ErrorHandler:
             .Rows = 1
             .FontSize = 13
 
-            .Item(0, 1) = _T("品名", "")
-            .Item(0, 2) = _T("價別", "")
-            .Item(0, 3) = _T("數", "")
-            .Item(0, 4) = _T("金額", "")
+            .Item(0, FGTMP_ItemName) = _T("品名", "")
+            .Item(0, FGTMP_PriceCap) = _T("價別", "")
+            .Item(0, FGTMP_Qty) = _T("數", "")
+            .Item(0, FGTMP_Amt) = _T("金額", "")
             .Item(0, FGTMP_ItemNote) = _T("口味", "")
 
-            .ColHidden(8) = True
-            .ColHidden(5) = True
-            .ColHidden(6) = True
-            .ColHidden(7) = True
-            .ColHidden(9) = True
+            .ColHidden(FGTMP_TypeNo) = True
+            .ColHidden(FGTMP_Price) = True
+            .ColHidden(FGTMP_PriceType) = True
+            .ColHidden(FGTMP_ItemType) = True
+            .ColHidden(FGTMP_KPType) = True
             .ColHidden(FGTMP_DelMark) = True
             .ColHidden(FGTMP_MenuRemark) = True
             .ColHidden(FGTMP_AvailQty) = True
@@ -893,11 +890,11 @@ ErrorHandler:
             .ColHidden(FGTMP_Price3Cap) = True
             .ColHidden(FGTMP_ServType) = True
             .ColHidden(FGTMP_RNo) = True
-            .ColWidth(0) = lvWidth0
-            .ColWidth(1) = lvWidth1
-            .ColWidth(2) = lvWidth2
-            .ColWidth(3) = lvWidth3
-            .ColWidth(4) = lvWidth4
+            .ColWidth(FGTMP_ListNo) = lvWidth0
+            .ColWidth(FGTMP_ItemName) = lvWidth1
+            .ColWidth(FGTMP_PriceCap) = lvWidth2
+            .ColWidth(FGTMP_Qty) = lvWidth3
+            .ColWidth(FGTMP_Amt) = lvWidth4
             .ColWidth(FGTMP_ItemNote) = lvWidth5
 
             .ExtendLastCol = True
@@ -1159,7 +1156,7 @@ ErrorHandler:
         Dim lvTempAmtPP As Object = 0
         Dim lvTempPriceType As Object = 0
         Dim lvTempAmtDO As Object = 0
-        Dim lvCtrlFlag As String
+        Dim lvPriceType As String
         Dim lvICFlag As Object = False
         Dim lvDiscount As Object = 0
         Dim lvAvailQty As Integer
@@ -1175,7 +1172,7 @@ ErrorHandler:
             lvItemType = fgTmp.Item(lvRow, FGTMP_ItemType)
             ' This value comes from the price-type column. "N" means the IC top-up is taken from
             ' the row amount.
-            lvCtrlFlag = fgTmp.Item(lvRow, FGTMP_PriceType)
+            lvPriceType = fgTmp.Item(lvRow, FGTMP_PriceType)
             lvPrice = ValFS(fgTmp.Item(lvRow, FGTMP_Price))
             lvAmt = ValFS(fgTmp.Item(lvRow, FGTMP_Amt))
             lvQty = ValFS(fgTmp.Item(lvRow, FGTMP_Qty))
@@ -1210,7 +1207,7 @@ ErrorHandler:
 
             If lvAvailQty > 0 Then
                 lvTypeNo = fgTmp.Item(lvRow, FGTMP_TypeNo)
-                If CheckAvailQty(lvTypeNo, lvItemName, CDec(lvAvailQty), lvQty) = False Then
+                If CheckAvailQty(lvTypeNo, lvItemName, lvAvailQty, lvQty) = False Then
                     GoTo ExitProc
                 End If
             End If
@@ -1250,7 +1247,7 @@ ErrorHandler:
 
             If gvICType <> "" Then
                 If LeftFS(lvItemName, 4) = _T("IC加值", "") Then
-                    If lvCtrlFlag = "N" Then
+                    If lvPriceType = "N" Then
                         mvIC_ADDAMT = mvIC_ADDAMT + lvAmt
                     Else
                         ' Otherwise the top-up value is read from the item name after its fifth
@@ -1467,7 +1464,7 @@ ErrorHandler:
 
             ' 調整所有項目的 ID(Item(x, 0))
             For lvCurRow = 1 To .Rows - 1
-                .Item(lvCurRow, 0) = lvCurRow
+                .Item(lvCurRow, FGTMP_ListNo) = lvCurRow
             Next
 
             Call CalcTotal()
@@ -1769,7 +1766,7 @@ ErrorHandler:
         Dim beContinue1 As Boolean
         Dim beContinue2 As Boolean
         Dim lvSeqNo As Integer
-        Dim lvError As Boolean
+        Dim lvRet As Boolean
         Dim lvMsg As String = ""
         Dim lvNextNo As String = ""
         '儲存訂單資料
@@ -1782,7 +1779,7 @@ ErrorHandler:
         Dim lvOB_Printer As String
         Dim lvPackPrinter As String
         Dim lvActTime As Object
-        lvError = False
+        lvRet = False
         lvSeqNo = piSeqNo
         ' For gsAVM_CUST "S11" the order sequence comes from its own counter. OrderPID and TblSeq
         ' use it, while the check number keeps piSeqNo.
@@ -1910,7 +1907,7 @@ ErrorHandler:
         ' This check runs after the commit. A False result here does not remove the rows already
         ' saved.
         If oOrderI.ListNo < 1 Then
-            lvError = False
+            lvRet = False
             GoTo ExitProc
         End If
 
@@ -1954,7 +1951,7 @@ ErrorHandler:
             Case Else
                 Call frmTM88.PrintPack(oOrderH.OrderPID, lvActTime, lvPackPrinter)
         End Select
-        lvError = True
+        lvRet = True
 
 ExitProc:
         On Error Resume Next
@@ -1962,7 +1959,7 @@ ExitProc:
             goFC.RollbackTrans()
         End If
 
-        SaveNewOrder = lvError
+        SaveNewOrder = lvRet
         Exit Function
 
 ErrorHandler:
