@@ -74,8 +74,6 @@ Module bmAVM03
         Dim lRetDataBuffer(10) As Byte
         Dim lLen As Integer
         Dim lDataLen As Integer
-        Dim lTemp As Byte
-        Dim lData1() As Byte            '運算
         Dim lstartTime As Date
         Dim lRetCheckSum() As Byte      '傳回檢查碼
         Dim lTmpCmd As String = ""      '傳出指令
@@ -112,10 +110,7 @@ Module bmAVM03
         cmd1(1) = &H2
         cmd1(2) = &H73
         cmd1(3) = lbCmd
-        ReDim lData1(-1)
-        lData1 = cmd1
-        lTemp = Nothing
-        lRetCheckSum = lCRC.ComputeCheckSumBytes(lData1)
+        lRetCheckSum = lCRC.ComputeCheckSumBytes(cmd1)
         Dim cmd() As Byte = {&H5A, &H80, &H2, &H73, lbCmd, lRetCheckSum(0), lRetCheckSum(1)}
         PortPut(lPort, cmd)     '傳出退幣的指令
         lstartTime = Now()
@@ -137,7 +132,7 @@ Module bmAVM03
                 WriteLog("DumpCoin:" + "(" + CStr(LReadLen) + ")" + HexDumpA(lByte, 10, " "))
             End If
 
-            If lReturnBuf(3) = &HF5 Then
+            If lReturnBuf(3) = SSP_RESPONSE_COMMAND_NOT_PROCESSED Then
 
                 lTmpStr = "PayCoin_ERROR(F5):請檢查錢箱狀態燈號是否為綠燈"
                 WriteLog(lTmpStr)
@@ -333,7 +328,7 @@ L1:
         lLen = 0
         PortRead(piPtr, lReturnBuf, 14, lLen)      '讀取接收的指令
         WriteLog("Enable_GetBytes:" & CStr(lLen) & "=>" + HexDumpA(lReturnBuf, 10, " "))
-        If lReturnBuf(2) = &H1 And lReturnBuf(3) = &HF0 Then lOK = True
+        If lReturnBuf(2) = &H1 And lReturnBuf(3) = SSP_RESPONSE_OK Then lOK = True
 L2:
         On Error Resume Next
 
@@ -364,7 +359,7 @@ L1:
         ReDim lReturnBuf(10)
         lLen = 0
         PortRead(piPtr, lReturnBuf, 10, lLen)      '讀取接收的指令
-        If lReturnBuf(2) = &H1 And lReturnBuf(3) = &HF0 Then
+        If lReturnBuf(2) = &H1 And lReturnBuf(3) = SSP_RESPONSE_OK Then
             WriteLog("Disable_COIN: OK")
         Else
             WriteLog("Disable_COIN: Get= " + CStr(lLen) + "Bytes, " + HexDumpA(lReturnBuf, 10, " "))
@@ -413,7 +408,7 @@ L1:
             WriteLog("GetPay_COIN_ERRMSG:" + HexDumpA(lReturnBuf, 10, " "))    '寫入訊息
             GoTo L2
         End If
-        If (lReturnBuf(2) = &H1 And lReturnBuf(3) = &HF0) Then       '回應正常
+        If (lReturnBuf(2) = &H1 And lReturnBuf(3) = SSP_RESPONSE_OK) Then       '回應正常
             WriteLog("GetPay_COIN:回應正常:01 F0")
             lOK = True
             GoTo L2
@@ -807,7 +802,6 @@ L1:
         Dim lRetCheckSum() As Byte
         Dim lOK As Boolean = False
         Dim lTmpCmd As String = ""
-        Dim lTmpCmd1() As Byte
         Dim lByte(10) As Byte
         Dim lLen As Integer = 0
         Dim lRdLen As Integer = 0
@@ -822,10 +816,8 @@ L1:
         lCmdHD(0) = &H80
         lCmdHD(1) = &H1
         lCmdHD(2) = &H7
-        ReDim lTmpCmd1(-1)
-        lTmpCmd1 = lCmdHD
         moCRC = New HurcoCRC.CRC16CCITT(HurcoCRC.CRC16CCITT.InitialCRCValue.NonZero1)
-        lRetCheckSum = moCRC.ComputeCheckSumBytes(lTmpCmd1)
+        lRetCheckSum = moCRC.ComputeCheckSumBytes(lCmdHD)
         Dim lCmd() As Byte = {&H5A, &H80, &H1, &H7, &H12, &H2}    'Request ID
         ReDim lByte(10)
         PortPut(lP, lCmd)     '傳出 ID指令
@@ -844,18 +836,18 @@ L1:
             GoTo L2
         End If
 
-        Dim lPort2() As Byte
-        ReDim lPort2(10)
+        Dim lDataBuf() As Byte
+        ReDim lDataBuf(10)
         lRdLen = lByte(2) - 1
         WriteLog("CheckCoinERR:" + HexDumpA(lByte, 10, " ")) '寫入訊息
 
         If lRdLen > 0 Then                    '還有未接收資料
-            Call PortRead(lP, lPort2, lRdLen, lLen)  '讀取未收的bytes
-            WriteLog("CheckCoinERR:" + "(" + CStr(lRdLen) + ")" + HexDumpA(lPort2, 10, " "))
+            Call PortRead(lP, lDataBuf, lRdLen, lLen)  '讀取未收的bytes
+            WriteLog("CheckCoinERR:" + "(" + CStr(lRdLen) + ")" + HexDumpA(lDataBuf, 10, " "))
         End If
 
         lStr1 = Hex(lByte(3))
-        If lByte(3) = &HF0 Then
+        If lByte(3) = SSP_RESPONSE_OK Then
             lTmpStr = ""
             GoTo L2
         End If
@@ -1498,8 +1490,6 @@ L1:
         Dim lByte(12) As Byte
         Dim lQuery(5) As Byte
         Dim lRetBuffer(10) As Byte
-        Dim lTemp As Byte
-        Dim lData1() As Byte
         Dim lStartTime As Date
         Dim lRetCheckSum() As Byte
         Dim lLen As Integer
@@ -1535,10 +1525,7 @@ L1:
             lCmd1(1) = &H2
             lCmd1(2) = &H73
             lCmd1(3) = lbCmd
-            ReDim lData1(-1)
-            lData1 = lCmd1
-            lTemp = Nothing
-            lRetCheckSum = moCRC.ComputeCheckSumBytes(lData1)
+            lRetCheckSum = moCRC.ComputeCheckSumBytes(lCmd1)
             Dim liCmd() As Byte = {&H5A, &H80, &H2, &H73, lbCmd, lRetCheckSum(0), lRetCheckSum(1)}
             PortPut(piPtr, liCmd)     '傳出退幣的指令
             lStartTime = Now()
@@ -1563,7 +1550,7 @@ L1:
                 WriteLog("PayCoin:" + "(" + CStr(LReadLen) + ")" + HexDumpA(lByte1, 10, " "))
             End If
 
-            If lByte(3) = &HF5 Then
+            If lByte(3) = SSP_RESPONSE_COMMAND_NOT_PROCESSED Then
                 WriteLog("PayCoin_ERROR(F5):請檢查錢箱狀態燈號是否為綠燈")
                 GoTo L3
             End If
@@ -1738,8 +1725,6 @@ L1:
         For i = 0 To pArray.Count - 1
             tmpSum = tmpSum + pArray(i)
         Next
-        ReDim array1(0)
-        array1(0) = &H64
         array1 = System.BitConverter.GetBytes(tmpSum Mod 256)
         Return array1(0)
     End Function

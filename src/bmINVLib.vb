@@ -292,7 +292,7 @@ ErrHandle:
         Dim vListNo As Integer
         Dim vStoreNo As String
         Dim vItemType As String
-        Dim vItemTotalQty As Decimal, vPreTaxAmt As Decimal
+        Dim vItemAmt As Decimal, vPreTaxAmt As Decimal
         Dim vD1Amt As Decimal, vD2Amt As Decimal
         Dim vTotalDscp As String, vAmt1 As Decimal
         Dim vPayType_InvE As String, vTemp As Object
@@ -635,7 +635,7 @@ ErrHandle:
                 vItemPriceCap = pRST("PriceCap") & ""
                 vItemPrice = ValFS(pRST("Price") & "")
                 vItemQty = ValFS(pRST("Qty") & "")
-                vItemTotalQty = ValFS(pRST("Amt") & "")
+                vItemAmt = ValFS(pRST("Amt") & "")
 
                 ' A fractional quantity, a fractional price, or a price times quantity that
                 ' differs from Amt all collapse the item to quantity 1 at the Amt total. For
@@ -643,17 +643,17 @@ ErrHandle:
                 ' whole quantity.
                 If vItemQty <> Int(vItemQty) Then
                     vItemQty = 1
-                    vItemPrice = vItemTotalQty
+                    vItemPrice = vItemAmt
                 End If
 
                 If vItemPrice <> Int(vItemPrice) Then
                     vItemQty = 1
-                    vItemPrice = vItemTotalQty
+                    vItemPrice = vItemAmt
                 End If
 
-                If vItemPrice * vItemQty <> vItemTotalQty Then
+                If vItemPrice * vItemQty <> vItemAmt Then
                     vItemQty = 1
-                    vItemPrice = vItemTotalQty
+                    vItemPrice = vItemAmt
                 End If
 
                 ' vTemp keeps the price after that collapse but before the return sign flip below,
@@ -674,7 +674,7 @@ ErrHandle:
                     Case "S2", "A1", "T1", "SX", "AN", "TN"
                         ' With chkInvNoS2A1 set to "Y", zero-amount items of these types are
                         ' skipped before a ListNo is taken, so the numbering stays continuous.
-                        If vItemTotalQty = 0 And vchkInvNoS2A1 = "Y" Then
+                        If vItemAmt = 0 And vchkInvNoS2A1 = "Y" Then
                             GoTo MoveNext
                         End If
                     Case Else
@@ -693,12 +693,12 @@ ErrHandle:
                 If vTemp < 0 Then
 
                     If vItemType = "IA" Then
-                        vD1Amt = vD1Amt + vItemTotalQty
+                        vD1Amt = vD1Amt + vItemAmt
                     Else
                         ' Negative-price items other than IA add their Amt, sign flipped, to
                         ' vD2Amt, so a -30 line adds 30 to the discount that is split below. The
                         ' item line itself shows the price in its name and zero amounts.
-                        vD2Amt = vD2Amt - vItemTotalQty
+                        vD2Amt = vD2Amt - vItemAmt
                     End If
 
                     ' Item line fields are name:qty:price:flag:amount. Here the price and amount
@@ -713,7 +713,7 @@ ErrHandle:
                     ' NT items add only to the tax-free total and carry "NT" in the flag field.
                     ' They never reach vPreTaxAmt or the taxable discount cap.
                     If vItemType = "NT" Then
-                        vNTaxAmt = vNTaxAmt + vItemTotalQty
+                        vNTaxAmt = vNTaxAmt + vItemAmt
                     Else
                         vPreTaxAmt4Bno = vPreTaxAmt4Bno + (vItemPrice * vItemQty)
 
@@ -722,7 +722,7 @@ ErrHandle:
                         End If
 
                         ' Zero-amount items print price 0 and add nothing to the pre-tax total.
-                        If vItemTotalQty <> 0 Then
+                        If vItemAmt <> 0 Then
                             vPreTaxAmt = vPreTaxAmt + (vItemPrice * vItemQty)
                         End If
                     End If
@@ -730,8 +730,8 @@ ErrHandle:
                     vLineText = vItemNameWithCap & ":"
                     vLineText = vLineText & CStr(vItemQty) & ":"
 
-                    If vItemTotalQty = 0 Then
-                        vLineText = vLineText & CStr(vItemTotalQty) & ":"
+                    If vItemAmt = 0 Then
+                        vLineText = vLineText & CStr(vItemAmt) & ":"
                     Else
                         vLineText = vLineText & CStr(vItemPrice) & ":"
                     End If
@@ -742,7 +742,7 @@ ErrHandle:
                         vLineText = vLineText & " "
                     End If
 
-                    vLineText = vLineText & ":" & CStr(vItemTotalQty)
+                    vLineText = vLineText & ":" & CStr(vItemAmt)
                 End If
 
                 vListNo = vListNo + 1
@@ -998,7 +998,6 @@ ErrHandle:
         ' vPayType_InvE is never set in this function, so no InvPayType record is written.
         vPayType_InvE = ""
 
-        Dim vvCheckNo As String = poInvPrn.CheckNo
 
         With poInvPrn
             InvE.POSID = .POSID
@@ -1155,7 +1154,6 @@ ErrHandle:
             plsItems.Add(vLineText)
 
             vPreTaxAmt = Int(vPreTaxAmt + 0.5)
-            poInvPrn.InvPreTaxAmt = vPreTaxAmt
             poInvPrn.InvPreTaxAmt = vPreTaxAmt
 
             ' All of the amount is treated as taxable, so the tax-free total is always 0.
