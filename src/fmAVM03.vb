@@ -379,19 +379,18 @@ ErrHand:
     Private Sub cmdMenuItem_Click(sender As Object, e As EventArgs) Handles cmdMenuItem.Click
         On Error GoTo ErrHand
         gsTime = Now()
-        Dim lsItemNo As String
+        Dim lsItemName As String
         Dim lButton As Button
         If miTypeNo < 0 Then GoTo ExitPoint
         lButton = TryCast(sender, Button)
-        ' Tag holds the ItemName set by the Disp routines, not an item number. It is passed as the
-        ' item key to AddOrderTmp.
-        lsItemNo = lButton.Tag
+        ' Tag holds the ItemName set by the Disp routines. It is passed as the item key to AddOrderTmp.
+        lsItemName = lButton.Tag
         lButton.Visible = False
         ' The form stays disabled until AddOrderTmp returns, so taps made meanwhile are not taken.
         Me.Enabled = False
         DoEvents()
 
-        fmList.AddOrderTmp(miTypeNo, lsItemNo, fgTmp)
+        fmList.AddOrderTmp(miTypeNo, lsItemName, fgTmp)
 ExitPoint:
         On Error Resume Next
         DoEvents()
@@ -413,7 +412,6 @@ ErrHand:
         lButton = TryCast(sender, Button)
         ' A Tag of "" or a paging tag turns into a number through Val.
         miTypeNo = Val(lButton.Tag)
-        Dim lsTypeString As String = lButton.Text
         msTypeName = lButton.Text
         ' The button role is recognised by its translated caption: paging, ranking, or a plain
         ' type.
@@ -825,17 +823,17 @@ ErrHand:
     Private Sub picItemImg_Click(sender As Object, e As EventArgs) Handles picItemImg.Click
         On Error GoTo ErrHand
         gsTime = Now()
-        Dim lsItemNo As String, lButton As Button, lButton2 As Button, liRow As Integer, lPic As PictureBox
+        Dim lsItemName As String, lButton As Button, lButton2 As Button, liRow As Integer, lPic As PictureBox
         If miTypeNo < 0 Then GoTo ExitPoint
         lPic = TryCast(sender, PictureBox)
         liRow = mItemImageList.IndexOf(lPic)
         lButton = mItemButtonList.Item(liRow)
-        lsItemNo = lButton.Tag
+        lsItemName = lButton.Tag
         lButton2 = mItemNameList.Item(liRow)
         lButton.Visible = False : lPic.Visible = False : lButton2.Visible = False
         Me.Enabled = False
         DoEvents()
-        fmList.AddOrderTmp(miTypeNo, lsItemNo, fgTmp)
+        fmList.AddOrderTmp(miTypeNo, lsItemName, fgTmp)
 ExitPoint:
         On Error Resume Next
         DoEvents()
@@ -851,18 +849,18 @@ ErrHand:
     Private Sub cmdItemName_Click(sender As Object, e As EventArgs) Handles cmdItemName.Click
         gsTime = Now()
         On Error GoTo ErrHand
-        Dim lsItemNo As String, lButton As Button, lButton2 As Button, liRow As Integer, lPic As PictureBox
+        Dim lsItemName As String, lButton As Button, lButton2 As Button, liRow As Integer, lPic As PictureBox
         If miTypeNo < 0 Then GoTo ExitPoint
         lButton2 = TryCast(sender, Button)
         liRow = mItemNameList.IndexOf(lButton2)
         lButton = mItemButtonList.Item(liRow)
         lPic = mItemImageList.Item(liRow)
-        lsItemNo = lButton.Tag
+        lsItemName = lButton.Tag
 
         lButton.Visible = False : lButton2.Visible = False : lPic.Visible = False
         Me.Enabled = False
         DoEvents()
-        fmList.AddOrderTmp(miTypeNo, lsItemNo, fgTmp)
+        fmList.AddOrderTmp(miTypeNo, lsItemName, fgTmp)
 ExitPoint:
         On Error Resume Next
         DoEvents()

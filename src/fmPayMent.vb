@@ -369,7 +369,7 @@ ErrorHandler:
         Dim vMsg As String
         Dim vOK As Boolean
         Dim Mx, Mx5 As COIN_BOX
-        Dim iOutput, Coins, LastPay As Integer
+        Dim iOutput, iPAY_BILL, iPAY_COIN As Integer
         If gsAVMTEST <> "Y" Then
             If Not CheckPrinterStatus("T70E2", gsAVM_PRN_PORT) Then
                 WriteLog("CheckPrinterStatus:Error")
@@ -460,12 +460,12 @@ ErrorHandler:
                 fmList.ShowMsg(vMsg)
                 fmAvmMsg.ShowMsg(vMsg, 0)
                 bmBase.DoEvents()
-                CashDP(iCHANGE, iOutput, Coins, LastPay, Mx5.C50, Mx5.C10, Mx5.C05, Mx5.C01)
+                CashDP(iCHANGE, iOutput, iPAY_BILL, iPAY_COIN, Mx5.C50, Mx5.C10, Mx5.C05, Mx5.C01)
             End If
             fmList.ACCEPT_BILL = (iActPay - iACCEPT_COIN)
             fmList.ACCEPT_COIN = iACCEPT_COIN
-            fmList.PAY_BILL = Coins
-            fmList.PAY_COIN = LastPay
+            fmList.PAY_BILL = iPAY_BILL
+            fmList.PAY_COIN = iPAY_COIN
             fmList.IN_01 = Mx.C01
             fmList.IN_05 = Mx.C05
             fmList.IN_10 = Mx.C10

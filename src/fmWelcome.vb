@@ -78,7 +78,7 @@ Err_Exit:
     ''' ByRef values. Otherwise a row is inserted with the caller's defaults and with TblType set to
     ''' the name. On error the defaults stay as passed.
     ''' </summary>
-    Private Sub CheckTbl(psTblName As String, ByRef psArecNo As String, ByRef psTblNo As String)
+    Private Sub CheckTbl(psTblName As String, ByRef psAreaNo As String, ByRef psTblNo As String)
 
         On Error GoTo Err_Exit
         FitsDB.goFC.SQL = " select * from tblinfo where tblname  = " & bmBase.QuotStr(psTblName, False)
@@ -86,11 +86,11 @@ Err_Exit:
         Dim lors As FitsRS
         lors = FitsDB.goFC.Execute("", 0)
         If Not lors.EOF Then
-            psArecNo = lors("AreaNO") & ""
+            psAreaNo = lors("AreaNO") & ""
             psTblNo = lors("TblNo") & ""
         Else
             loT = New TBLINFO
-            loT.AreaNo = psArecNo
+            loT.AreaNo = psAreaNo
             loT.TblNo = psTblNo
             loT.TblName = psTblName
             loT.TblType = psTblName
@@ -192,18 +192,18 @@ Err_Exit:
         gbPrintInv = False
 
         Dim lsInvPrintType As String = GetSetting("BK3", "IP", "InvPrintType")
-        Dim lsInvPortType As String = GetSetting("BK3", "IP", "InvPrintPort")
-        If lsInvPrintType = "" Or lsInvPortType = "" Then
+        Dim lsInvPrintPort As String = GetSetting("BK3", "IP", "InvPrintPort")
+        If lsInvPrintType = "" Or lsInvPrintPort = "" Then
             Exit Sub
         End If
         Dim lsNextInvNo = GetSetting("BK3", "IP", "NextInvNo")
 
-        If bmAVM03.CheckPrinterStatus(lsInvPrintType, lsInvPortType) = False Then
+        If bmAVM03.CheckPrinterStatus(lsInvPrintType, lsInvPrintPort) = False Then
             sErr = "發票機無法連線" & vbCrLf
             sErr = sErr & "紙卷位置不正常或其它狀態錯誤"
             sErr = sErr & "請把發票機關機重開"
             Call frmMsg.ShowMsg(sErr, "", False)
-            sErr = "發票機無法連線" & lsInvPortType
+            sErr = "發票機無法連線" & lsInvPrintPort
             Call WriteLog(sErr)
 
         End If
@@ -212,7 +212,7 @@ Err_Exit:
         sErr = "發票機型別:" & lsInvPrintType
         Call WriteLog(sErr)
 
-        sErr = "發票機Port:" & lsInvPortType
+        sErr = "發票機Port:" & lsInvPrintPort
         Call WriteLog(sErr)
 
         ' Fills OPDate from InvDate on older rows so that queries filtered by OPDate, such as the

@@ -245,10 +245,10 @@ L1:
         PickDscp = ""
         Me.Hide()
     End Sub
-    Sub ShowList(ByVal pData As List(Of String), psFieldTiltes As String, Optional psTitle As String = "")
+    Sub ShowList(ByVal pData As List(Of String), psFieldTitles As String, Optional psTitle As String = "")
         'no select	2011/11/15++++
 
-        _grid.FormatString = psFieldTiltes
+        _grid.FormatString = psFieldTitles
         _grid.Rows = 1
         _grid.FixedCols = 0
         If psTitle = "" Then psTitle = "資料選擇視窗"
@@ -269,8 +269,8 @@ L1:
     ''' Fills the grid by matching each name in psFieldNames to a FitsData key; columns with an
     ''' empty name stay blank.
     ''' </summary>
-    Function ShowSelect(ByRef piIndex As Integer, ByVal pData As List(Of FitsData), psFieldTiltes As String, psFieldNames As String, Optional psTitle As String = "", Optional pbReturn As Boolean = True) As Boolean
-        _grid.FormatString = psFieldTiltes
+    Function ShowSelect(ByRef piIndex As Integer, ByVal pData As List(Of FitsData), psFieldTitles As String, psFieldNames As String, Optional psTitle As String = "", Optional pbReturn As Boolean = True) As Boolean
+        _grid.FormatString = psFieldTitles
         _grid.ColNames = psFieldNames
         _grid.Rows = 1
         _grid.FixedCols = 0
@@ -357,10 +357,10 @@ L1:
         ErrorProc("ShowSelect")
         Resume Next
     End Function
-    Function ShowSelect(ByRef psKey As String, ByVal psSQL As String, psFieldTiltes As String, Optional psTitle As String = "", Optional ByVal piReturnFieldName As String = "") As Boolean
+    Function ShowSelect(ByRef psKey As String, ByVal psSQL As String, psFieldTitles As String, Optional psTitle As String = "", Optional ByVal psReturnFieldName As String = "") As Boolean
         Try
             Dim lRST = goFC.Execute(psSQL)
-            Return ShowSelect(psKey, lRST, psFieldTiltes, psTitle, piReturnFieldName)
+            Return ShowSelect(psKey, lRST, psFieldTitles, psTitle, psReturnFieldName)
         Catch ex As Exception
             WriteErr(ex, "fmSelect.ShowSelect(sql)")
             Return False
@@ -400,7 +400,7 @@ L1:
         ' RowData "S" is the multiple-selection mark. The yellow back color equals the grid's
         ' designer BackColor, so unmarking restores the normal look.
         If lsTemp = "S" Then '  color use for data select
-            _grid.SetRowBackColor(liRow, Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer)))
+            _grid.SetRowBackColor(liRow, Color.FromArgb(255, 255, 192))
             lsTemp = ""
         Else
             _grid.SetRowBackColor(liRow, Color.PowderBlue)

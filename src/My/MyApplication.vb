@@ -81,7 +81,7 @@ Partial Friend Class MyApplication
         End If
 
         '檢查參數設定是否直接測試mode
-        Dim sTemp3 As String  '是否 AVM(IDE)   
+        Dim sIniAVM As String  '是否 AVM(IDE)   
 
         '=====================
         ' 1.AVM(IDE) : Y = IDE/AVM 執行 , N = POS/AVM 執行
@@ -89,7 +89,7 @@ Partial Friend Class MyApplication
         ' 3.直接AVM window 測試 :
         '    屬效測試參數 AVM = Y
         '=====================
-        sTemp3 = getIni("PARAM", "AVM") 'Y: AVM 直接執行作業。 執行 AVM 時直接連線 + 作業
+        sIniAVM = getIni("PARAM", "AVM") 'Y: AVM 直接執行作業。 執行 AVM 時直接連線 + 作業
 
         s = getIni("PARAM", "GCNTPOS")   '是指直連台POS後台資料庫
         gsGCNTPOS = UCase(Trim(s))
@@ -106,7 +106,7 @@ Partial Friend Class MyApplication
             gCntStr = getIni("PARAM", "GCNT")   'SQL Server / AP java / pgDB
             gBK35EXEPATH = "C:\BK35\EXE"
             gsServerID = "POSSERVER"
-        ElseIf sTemp3 = "Y" Then '直接AVM window 測試 :  AVM
+        ElseIf sIniAVM = "Y" Then '直接AVM window 測試 :  AVM
 
             gIDMENUTitle = "AP7"
 
@@ -124,7 +124,7 @@ Partial Friend Class MyApplication
         WriteLog("IDMENU=" + MaskSecret(gIDMENUCNTSTR))
         WriteLog("GCNT=" + MaskSecret(gCntStr))
         WriteLog("GCNTPOS=" + gsGCNTPOS)
-        WriteLog("AVM=" + sTemp3)
+        WriteLog("AVM=" + sIniAVM)
 
         gAP7Path = App.Path
 
