@@ -194,8 +194,7 @@ ErrorHandler:
     ''' </summary>
     Public Function WriteInvLast(ByVal psNext As String, ByVal psLast As String, ByVal psFile As String, ByVal psMemo As String) As Boolean
         On Error GoTo ErrorHandler
-        Dim lvText As String = psNext & vbCrLf & psLast & vbCrLf
-        IO.File.WriteAllText(FSPath(psFile), lvText)
+        IO.File.WriteAllText(FSPath(psFile), psNext & vbCrLf & psLast & vbCrLf)
         Return True
 ErrorHandler:
         ErrorSave("WriteInvLast", "")

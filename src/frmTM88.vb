@@ -1,6 +1,6 @@
 ''' <summary>
-''' Receipt, refund slip and kitchen/order/pack tickets on the ESC/POS printers. Every print reads
-''' the saved OCHECK/ORDERI rows and sends Big5 text to the named port through PortOpen/PortPut.
+''' Receipt, refund slip and kitchen/order/pack tickets on the ESC/POS printers. The receipt and the
+''' tickets read the saved OCHECK/ORDERI rows; every print sends Big5 text to the named port through PortOpen/PortPut.
 ''' An empty printer name prints nothing.
 ''' </summary>
 Public Class frmTM88

@@ -1,4 +1,4 @@
-' Replacement of the outside grid control C1FlexGridClassic, written from the program's callers:
+' Replacement of the outside grid control C1FlexGridClassic:
 ' a WinForms control that keeps its cells (one fixed header row, optional fixed columns) and
 ' draws them, with the members and enums the designers and the code use.
 

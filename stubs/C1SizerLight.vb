@@ -1,4 +1,4 @@
-' Replacement of the outside component C1SizerLight, written from the program's callers: when
+' Replacement of the outside component C1SizerLight: when
 ' its host form is resized (the start-up sizes every form to the screen), it scales the form's
 ' controls (a grid's columns too), and their fonts when ResizeFonts is on, in proportion to the change of client size.
 
@@ -55,23 +55,23 @@ Namespace C1.Win.C1Sizer
 
         Private Sub Apply()
             If mForm Is Nothing OrElse mInit OrElse Not mEnabled OrElse mForm.WindowState = FormWindowState.Minimized Then Exit Sub
-            Dim now = mForm.ClientSize
-            If now = mSize OrElse mBase.Width = 0 OrElse mBase.Height = 0 OrElse now.Width = 0 OrElse now.Height = 0 Then Exit Sub
-            Dim sx = now.Width / mSize.Width, sy = now.Height / mSize.Height
+            Dim lSize = mForm.ClientSize
+            If lSize = mSize OrElse mBase.Width = 0 OrElse mBase.Height = 0 OrElse lSize.Width = 0 OrElse lSize.Height = 0 Then Exit Sub
+            Dim sx = lSize.Width / mSize.Width, sy = lSize.Height / mSize.Height
             ' Fonts follow the smaller of the two proportions to the designer's size.
-            Dim sf = FontScale(now) / FontScale(mSize)
-            mSize = now
+            Dim sf = FontScale(lSize) / FontScale(mSize)
+            mSize = lSize
             mForm.SuspendLayout()
             ScaleChildren(mForm, sx, sy, sf)
             mForm.ResumeLayout()
         End Sub
 
-        ' Parents before children, so that each control's own bounds are the last set. A font
-        ' equal to its parent's is inherited and follows the parent; others are scaled here.
         Private Function FontScale(ByVal sz As Size) As Double
             Return Math.Min(sz.Width / mBase.Width, sz.Height / mBase.Height)
         End Function
 
+        ' Parents before children, so that each control's own bounds are the last set. A font
+        ' equal to its parent's is inherited and follows the parent; others are scaled here.
         Private Sub ScaleChildren(ByVal parent As Control, ByVal sx As Double, ByVal sy As Double, ByVal sf As Double)
             Dim parentFont = parent.Font
             For Each c As Control In parent.Controls

@@ -1,4 +1,4 @@
-' Replacement of the maker's grid wrapper FitsGrid, written from its caller (frmSelectMPO): loads
+' Replacement of the maker's grid wrapper FitsGrid (its caller is frmSelectMPO): loads
 ' a FitsRS into a C1FlexGridClassic (header from FormatString, one row a record) and reads and
 ' writes cells by row and column number or name.
 

@@ -1,5 +1,5 @@
 ' Replacement of the utility library FitsVBUtility (module bmBase, class App and the framework's
-' globals), written from the calls in src/: settings in an INI file, a dated log, error reports,
+' globals): settings in an INI file, a dated log, error reports,
 ' text/number/date helpers, files and processes, small UI helpers. Serial ports: FitsVBUtility.Ports.vb.
 Namespace FitsVBUtility
 
