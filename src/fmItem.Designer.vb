@@ -25,7 +25,7 @@ Partial Class fmItem
         Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(fmItem))
         Me.pnlMain = New System.Windows.Forms.Panel()
-        Me.v = New System.Windows.Forms.Panel()
+        Me.pnlItem = New System.Windows.Forms.Panel()
         Me.lblQty = New System.Windows.Forms.Button()
         Me.cmdN05 = New System.Windows.Forms.Button()
         Me.cmdN04 = New System.Windows.Forms.Button()
@@ -45,7 +45,7 @@ Partial Class fmItem
         Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
         Me.cmdExit = New System.Windows.Forms.Button()
         Me.pnlMain.SuspendLayout()
-        Me.v.SuspendLayout()
+        Me.pnlItem.SuspendLayout()
         CType(Me.picItemImg, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.C1SizerLight1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -53,7 +53,7 @@ Partial Class fmItem
         'pnlMain
         '
         Me.pnlMain.BackColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
-        Me.pnlMain.Controls.Add(Me.v)
+        Me.pnlMain.Controls.Add(Me.pnlItem)
         Me.pnlMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.pnlMain.Location = New System.Drawing.Point(0, 0)
         Me.pnlMain.Margin = New System.Windows.Forms.Padding(4)
@@ -61,29 +61,29 @@ Partial Class fmItem
         Me.pnlMain.Size = New System.Drawing.Size(640, 662)
         Me.pnlMain.TabIndex = 3
         '
-        'v
+        'pnlItem
         '
-        Me.v.BackColor = System.Drawing.Color.White
-        Me.v.Controls.Add(Me.cmdExit)
-        Me.v.Controls.Add(Me.lblQty)
-        Me.v.Controls.Add(Me.cmdN05)
-        Me.v.Controls.Add(Me.cmdN04)
-        Me.v.Controls.Add(Me.cmdN03)
-        Me.v.Controls.Add(Me.cmdN02)
-        Me.v.Controls.Add(Me.cmdN01)
-        Me.v.Controls.Add(Me.lblItemDscp)
-        Me.v.Controls.Add(Me.cmdOK)
-        Me.v.Controls.Add(Me.txtItemDscp)
-        Me.v.Controls.Add(Me.picItemImg)
-        Me.v.Controls.Add(Me.txtItemNote)
-        Me.v.Controls.Add(Me.cmdItemNote)
-        Me.v.Controls.Add(Me.lbl01)
-        Me.v.Controls.Add(Me.cmdAdd)
-        Me.v.Controls.Add(Me.cmdMinus)
-        Me.v.Location = New System.Drawing.Point(1, 1)
-        Me.v.Name = "v"
-        Me.v.Size = New System.Drawing.Size(639, 658)
-        Me.v.TabIndex = 0
+        Me.pnlItem.BackColor = System.Drawing.Color.White
+        Me.pnlItem.Controls.Add(Me.cmdExit)
+        Me.pnlItem.Controls.Add(Me.lblQty)
+        Me.pnlItem.Controls.Add(Me.cmdN05)
+        Me.pnlItem.Controls.Add(Me.cmdN04)
+        Me.pnlItem.Controls.Add(Me.cmdN03)
+        Me.pnlItem.Controls.Add(Me.cmdN02)
+        Me.pnlItem.Controls.Add(Me.cmdN01)
+        Me.pnlItem.Controls.Add(Me.lblItemDscp)
+        Me.pnlItem.Controls.Add(Me.cmdOK)
+        Me.pnlItem.Controls.Add(Me.txtItemDscp)
+        Me.pnlItem.Controls.Add(Me.picItemImg)
+        Me.pnlItem.Controls.Add(Me.txtItemNote)
+        Me.pnlItem.Controls.Add(Me.cmdItemNote)
+        Me.pnlItem.Controls.Add(Me.lbl01)
+        Me.pnlItem.Controls.Add(Me.cmdAdd)
+        Me.pnlItem.Controls.Add(Me.cmdMinus)
+        Me.pnlItem.Location = New System.Drawing.Point(1, 1)
+        Me.pnlItem.Name = "pnlItem"
+        Me.pnlItem.Size = New System.Drawing.Size(639, 658)
+        Me.pnlItem.TabIndex = 0
         '
         'lblQty
         '
@@ -314,8 +314,8 @@ Partial Class fmItem
         Me.Name = "fmItem"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.pnlMain.ResumeLayout(False)
-        Me.v.ResumeLayout(False)
-        Me.v.PerformLayout()
+        Me.pnlItem.ResumeLayout(False)
+        Me.pnlItem.PerformLayout()
         CType(Me.picItemImg, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.C1SizerLight1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
@@ -324,7 +324,7 @@ Partial Class fmItem
     Friend WithEvents pnlMain As System.Windows.Forms.Panel
     Friend WithEvents C1SizerLight1 As C1.Win.C1Sizer.C1SizerLight
     Friend WithEvents Timer1 As System.Windows.Forms.Timer
-    Friend WithEvents v As System.Windows.Forms.Panel
+    Friend WithEvents pnlItem As System.Windows.Forms.Panel
     Friend WithEvents cmdAdd As System.Windows.Forms.Button
     Friend WithEvents cmdMinus As System.Windows.Forms.Button
     Friend WithEvents lbl01 As System.Windows.Forms.Label

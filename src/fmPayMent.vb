@@ -368,7 +368,7 @@ ErrorHandler:
         Dim vC As String
         Dim vMsg As String
         Dim vOK As Boolean
-        Dim Mx, Mx5 As COIN_BOX
+        Dim MxIn, MxOut As COIN_BOX
         Dim iOutput, iPAY_BILL, iPAY_COIN As Integer
         If gsAVMTEST <> "Y" Then
             If Not CheckPrinterStatus("T70E2", gsAVM_PRN_PORT) Then
@@ -421,8 +421,8 @@ ErrorHandler:
             If gsAVM_NO_COIN = "Y" Then
                 L70Accept(iAmt, iActPay)
             Else
-                AcceptPay(iAmt, iActPay, Mx.C50, Mx.C10, Mx.C05, Mx.C01, fmAvmMsg.txtMsg)
-                iACCEPT_COIN = Mx.C50 * 50 + Mx.C10 * 10 + Mx.C05 * 5 + Mx.C01
+                AcceptPay(iAmt, iActPay, MxIn.C50, MxIn.C10, MxIn.C05, MxIn.C01, fmAvmMsg.txtMsg)
+                iACCEPT_COIN = MxIn.C50 * 50 + MxIn.C10 * 10 + MxIn.C05 * 5 + MxIn.C01
             End If
             vMsg = "應收  : " & iAmt & "  已收:" & iActPay
             fmAvmMsg.ShowMsg(vMsg, 0)
@@ -460,21 +460,21 @@ ErrorHandler:
                 fmList.ShowMsg(vMsg)
                 fmAvmMsg.ShowMsg(vMsg, 0)
                 bmBase.DoEvents()
-                CashDP(iCHANGE, iOutput, iPAY_BILL, iPAY_COIN, Mx5.C50, Mx5.C10, Mx5.C05, Mx5.C01)
+                CashDP(iCHANGE, iOutput, iPAY_BILL, iPAY_COIN, MxOut.C50, MxOut.C10, MxOut.C05, MxOut.C01)
             End If
             fmList.ACCEPT_BILL = (iActPay - iACCEPT_COIN)
             fmList.ACCEPT_COIN = iACCEPT_COIN
             fmList.PAY_BILL = iPAY_BILL
             fmList.PAY_COIN = iPAY_COIN
-            fmList.IN_01 = Mx.C01
-            fmList.IN_05 = Mx.C05
-            fmList.IN_10 = Mx.C10
-            fmList.IN_50 = Mx.C50
+            fmList.IN_01 = MxIn.C01
+            fmList.IN_05 = MxIn.C05
+            fmList.IN_10 = MxIn.C10
+            fmList.IN_50 = MxIn.C50
 
-            fmList.OUT_01 = Mx5.C01
-            fmList.OUT_05 = Mx5.C05
-            fmList.OUT_10 = Mx5.C10
-            fmList.OUT_50 = Mx5.C50
+            fmList.OUT_01 = MxOut.C01
+            fmList.OUT_05 = MxOut.C05
+            fmList.OUT_10 = MxOut.C10
+            fmList.OUT_50 = MxOut.C50
         End If
         vC = "收現: " & iActPay & ", 找零: " & iCHANGE
         fmList.ShowMsg(vC)
